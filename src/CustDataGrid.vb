@@ -1,0 +1,83 @@
+Public Class CustDataGrid
+    Inherits DataGrid
+
+    Private Const WM_KEYDOWN As Integer = &H100
+    Private Const WM_HSCROLL As Integer = &H114
+
+    ''' <summary>
+    ''' Handles Delete, Shift+Delete and Ctrl+Delete only when a row is selected; other keys go to
+    ''' the base grid.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
+        Try
+            Dim r As Integer
+            Dim rr As Boolean = False
+            Dim cur As BindingManagerBase = Me.BindingContext(Me.DataSource)
+            Dim drv As DataRowView = cur.Current
+            For r = 0 To cur.Count - 1
+                If IsSelected(r) = True Then
+                    rr = True
+                    Exit For
+                End If
+            Next r
+            If (keyData = System.Windows.Forms.Keys.Delete Or keyData = CType(System.Windows.Forms.Keys.Shift + System.Windows.Forms.Keys.Delete, System.Windows.Forms.Keys) Or keyData = CType(System.Windows.Forms.Keys.Control + System.Windows.Forms.Keys.Delete, System.Windows.Forms.Keys)) And rr = True Then
+                ' One protected row in the selection cancels the whole deletion.
+                If drv.Row.Table.TableName = "SprKoef" Then
+                    For r = 0 To cur.Count - 1
+                        If IsSelected(r) And CType(Me.Item(r, 0), Date).Year = 2008 Then
+                            MessageBox.Show("Коэффициенты на 2008 г. удалять нельзя!", "Защита данных", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Return True
+                        End If
+                    Next r
+                ElseIf drv.Row.Table.TableName = "SprRezerv" Then
+                    For r = 0 To cur.Count - 1
+                        If IsSelected(r) And Me.Item(r, 0) = 4 Then
+                            MessageBox.Show("НДС удалять нельзя!", "Защита данных", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Return True
+                        End If
+                    Next r
+                End If
+                ' Button2 makes No the default; No consumes the key.
+                If MessageBox.Show("Удалить выделенные записи?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then Return True
+                ' Returning True stops the base grid deleting again; other grids get the base
+                ' delete.
+                If Me.Name = "DgLsm" Then
+                    Dim dv As DataView = CType(cur.Current, DataRowView).DataView
+                    Dim dv1 As New DataView(dv.Table)
+                    Dim rfs As String = dv.RowFilter
+                    For r = 0 To dv.Count - 1
+                        If IsSelected(r) Then
+                            ' An m=1 row takes its m=2 rows whose p starts with its p, e.g. '01'
+                            ' takes '01.1'.
+                            If dv(r).Item("m") = 1 Then
+                                dv1.RowFilter = rfs + " and m=2 and p like '" & dv(r).Item("p") & "%'"
+                                ' Setting m to 7 drops the row out of dv1, so Count reaches zero.
+                                While dv1.Count > 0
+                                    dv1(0).BeginEdit()
+                                    dv1(0).Item("m") = 7
+                                    dv1(0).EndEdit()
+                                End While
+                            End If
+                            ' Only marked here; deleting would shift positions that IsSelected(r)
+                            ' reads.
+                            dv(r).BeginEdit()
+                            dv(r).Item("m") = 7
+                            dv(r).EndEdit()
+                        End If
+                    Next r
+                    dv.RowFilter = rfs + " and m=7"
+                    While dv.Count > 0
+                        dv(0).Delete()
+                    End While
+                    dv.RowFilter = rfs
+                    Return True
+                End If
+            End If
+            Return MyBase.ProcessDialogKey(keyData)
+        Catch ex As Exception
+            Return True
+        End Try
+    End Function
+
+
+End Class
