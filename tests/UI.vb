@@ -1,0 +1,115 @@
+''' <summary>
+''' Runs the program's forms for the tests: one UI thread with a message loop, a fresh copy of
+''' the run folder as the current directory, and answers to the message boxes and dialogs the
+''' program opens, given in the order they come.
+''' </summary>
+Public Module UI
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly answers As New Queue(Of Action(Of Form))
+    Private ReadOnly seen As New HashSet(Of Form)
+    Private uiThread As Threading.Thread
+    Private marshal As Control
+    Private timer As Timer
+
+    ''' <summary>Runs body on the UI thread and rethrows what it throws.</summary>
+    Public Sub Run(ByVal body As Action)
+        If uiThread Is Nothing Then Start()
+        Dim err As Exception = Nothing
+        marshal.Invoke(New MethodInvoker(Sub()
+                                             Try
+                                                 body()
+                                             Catch ex As Exception
+                                                 err = ex
+                                             End Try
+                                         End Sub))
+        If Not err Is Nothing Then Throw New Exception(err.ToString, err)
+    End Sub
+
+    ''' <summary>A fresh run folder as the current directory, and the main window loaded in it.</summary>
+    Public Function NewMain() As frmMain
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "smeta-" & Guid.NewGuid().ToString("N"))
+        Dim src As String = Path.GetDirectoryName(GetType(frmMain).Assembly.Location)
+        Directory.CreateDirectory(dir)
+        For Each f As String In Directory.GetFiles(src, "*.x").Concat(Directory.GetFiles(src, "*.sql"))
+            File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
+        Next
+        For Each sub1 As String In {"Est", "Xml"}
+            Directory.CreateDirectory(Path.Combine(dir, sub1))
+            For Each f As String In Directory.GetFiles(Path.Combine(src, sub1))
+                File.Copy(f, Path.Combine(dir, sub1, Path.GetFileName(f)))
+            Next
+        Next
+        Environment.CurrentDirectory = dir
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f Is marshal Then f.Dispose()
+        Next
+        modPublicVar.frmBB = Nothing
+        modPublicVar.frmBBF = Nothing
+        Messages.Clear()
+        answers.Clear()
+        Dim main As New frmMain
+        main.Show()
+        Return main
+    End Function
+
+    ''' <summary>The next modal window is handed to answer, which closes it.</summary>
+    Public Sub Answer(ByVal answer As Action(Of Form))
+        answers.Enqueue(answer)
+    End Sub
+
+    ''' <summary>The next message box is answered with result.</summary>
+    Public Sub Answer(ByVal result As DialogResult)
+        answers.Enqueue(Sub(f) f.DialogResult = result)
+    End Sub
+
+    ''' <summary>Presses a toolbar button as a click does.</summary>
+    Public Sub Press(ByVal bar As ToolBar, ByVal button As ToolBarButton)
+        Dim m As Reflection.MethodInfo = GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        m.Invoke(bar, New Object() {New ToolBarButtonClickEventArgs(button)})
+    End Sub
+
+    ''' <summary>Calls a form's own event handler by name.</summary>
+    Public Sub Handle(ByVal target As Object, ByVal name As String, Optional ByVal e As EventArgs = Nothing)
+        Dim m As Reflection.MethodInfo = target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        m.Invoke(target, New Object() {target, If(e, EventArgs.Empty)})
+    End Sub
+
+    Public Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
+    End Function
+
+    Private Sub Start()
+        Dim ready As New Threading.ManualResetEvent(False)
+        uiThread = New Threading.Thread(Sub()
+                                            marshal = New Form
+                                            Dim h As IntPtr = marshal.Handle
+                                            timer = New Timer
+                                            timer.Interval = 50
+                                            AddHandler timer.Tick, AddressOf Tick
+                                            timer.Start()
+                                            ready.Set()
+                                            Application.Run()
+                                        End Sub)
+        uiThread.SetApartmentState(Threading.ApartmentState.STA)
+        uiThread.IsBackground = True
+        uiThread.Start()
+        ready.WaitOne()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Visible Then
+                seen.Remove(f)
+            ElseIf f.Modal AndAlso Not seen.Contains(f) Then
+                seen.Add(f)
+                Dim isBox As Boolean = f.GetType().Name = "MessageBoxForm"
+                If isBox Then Messages.Add(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f).ToString)
+                If answers.Count > 0 Then
+                    answers.Dequeue()(f)
+                Else
+                    f.DialogResult = If(isBox, DialogResult.OK, DialogResult.Cancel)
+                End If
+            End If
+        Next
+    End Sub
+End Module
