@@ -1,7 +1,7 @@
 -- Demo reference database "РСС-2008" for the Jet stand-in (stubs/OleDb): the stand-in makes
 -- Bdemo3.est from this script when the file is missing. Codes (obosn) read part, ".", type of
 -- work (2 digits), section (2 digits), group (3 digits), "-", indicator.
-CREATE TABLE regions (kod TINYINT PRIMARY KEY, naim VARCHAR(100));
+CREATE TABLE regions (kod SMALLINT PRIMARY KEY, naim VARCHAR(100));
 CREATE TABLE structura (part TINYINT, shifr TINYINT, n_shifr VARCHAR(255), nomer TINYINT, n_nomer VARCHAR(255), otdel TINYINT, n_otdel VARCHAR(255), razdel TINYINT, n_razdel VARCHAR(255), n_tab SMALLINT, naim VARCHAR(255));
 CREATE TABLE obosn (part TINYINT, shifr TINYINT, nomer TINYINT, n_tab SMALLINT, kod INT, obosn VARCHAR(20), namer VARCHAR(255), ed_izm VARCHAR(20));
 CREATE TABLE obosn_0 (part TINYINT, shifr TINYINT, nomer TINYINT, n_tab SMALLINT, kod INT, rab DOUBLE, mat DOUBLE);

@@ -381,6 +381,7 @@ Partial Public Class frmMain
             Me.Razdel.ForeColor = Color.Black
             ' The "rr" table must hold at least one section, or setting index 0 throws.
             Me.Razdel.SelectedIndex = 0
+            Razdel_SelectedValueChanged(Razdel, EventArgs.Empty)
             For Each rw In mdsSpr.Tables(0).Rows
                 Me.RNaim.Items.Add(rw("NaimR"))
             Next
@@ -417,7 +418,7 @@ Partial Public Class frmMain
 
     Private Sub LsmItog(ByVal filtr As Short)
         Dim dr As Object
-        If DgLsm.CurrentRowIndex <> -1 Then
+        If cm.Position <> -1 Then
             ' Grid columns 9 to 11 are read by position, so the table style's column order must
             ' not change.
             St1.Text = DgLsm.Item(DgLsm.CurrentRowIndex, 9)

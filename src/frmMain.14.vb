@@ -449,8 +449,8 @@ Partial Public Class frmMain
 
         frmM = Me
         Try
-            ' RFreg is assigned to Reg after readRF, converted with CByte. Any value placed here
-            ' must fit in a Byte.
+            ' RFreg is assigned to Reg after readRF, converted with CShort like the regions' kod
+            ' and the estimates' R.
             RFreg = "65"
             ' These paths depend on the working directory, not the program's own folder. Starting
             ' the program from another directory changes where it looks.
@@ -625,7 +625,7 @@ Partial Public Class frmMain
         End If
         makeDGStyle()
         readRF()
-        Me.Reg.SelectedValue = CByte(RFreg)
+        Me.Reg.SelectedValue = CShort(RFreg)
         Me.Text = Me.Text & "  (регион: " & Me.Reg.Text & ")"
 
     End Sub

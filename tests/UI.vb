@@ -22,7 +22,7 @@ Public Module UI
                                                  err = ex
                                              End Try
                                          End Sub))
-        If Not err Is Nothing Then Throw New Exception(err.ToString, err)
+        If Not err Is Nothing Then Throw New Exception(String.Join(vbLf, Messages) & vbLf & err.ToString, err)
     End Sub
 
     ''' <summary>A fresh run folder as the current directory, and the main window loaded in it.</summary>
@@ -105,7 +105,12 @@ Public Module UI
                 Dim isBox As Boolean = f.GetType().Name = "MessageBoxForm"
                 If isBox Then Messages.Add(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f).ToString)
                 If answers.Count > 0 Then
-                    answers.Dequeue()(f)
+                    Try
+                        answers.Dequeue()(f)
+                    Catch ex As Exception
+                        Messages.Add(ex.ToString)
+                        f.DialogResult = DialogResult.Cancel
+                    End Try
                 Else
                     f.DialogResult = If(isBox, DialogResult.OK, DialogResult.Cancel)
                 End If
