@@ -1,0 +1,93 @@
+Public Class TreeTests
+    Private Function Names(ByVal nodes As TreeNodeCollection) As String()
+        Return nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub CreateMakesFoldersObjectsAndEstimatesButNotInTheBin()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim folder As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbP", "Новая папка")
+                   Estimates.Create(main, main.TreeDB.Nodes(0), "rbP", "Новая папка")
+                   Assert.Equal({"Мои сметы", "Новая папка", "Новая папка1", "Корзина"}, Names(main.TreeDB.Nodes))
+                   Estimates.Create(main, folder, "rbOb", "Объект")
+                   Dim est As TreeNode = Estimates.Create(main, folder, "rbLs", "Смета")
+                   Assert.Equal({"O1", "L1"}, folder.Nodes.Cast(Of TreeNode).Select(Function(n) CStr(n.Tag)).ToArray())
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Новая папка/1.0")
+                   Assert.Equal("Новый раздел", ds.Tables("rr").Rows(0)("Rn"))
+                   Assert.Equal(1.0, ds.Tables("rr").Rows(0)("i"))
+                   ' Nothing is created inside the bin.
+                   main.TreeDB.SelectedNode = main.TreeDB.Nodes(3)
+                   UI.Answer(Sub(f)
+                                 CType(f, frmIns).BtnOkIns.PerformClick()
+                             End Sub)
+                   UI.Press(main.tBar, main.BtnNew)
+                   Assert.Equal(0, main.TreeDB.Nodes(3).Nodes.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeletedEstimateGoesToTheBinAndComesBack()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   main.TreeDB.SelectedNode = est
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnDel)
+                   Assert.Equal("Поместить - Смета в корзину?", UI.Messages.Last())
+                   Assert.Empty(main.TreeDB.Nodes(0).Nodes)
+                   Dim binned As TreeNode = main.TreeDB.Nodes(1).Nodes(0)
+                   Assert.Equal("xL1", binned.Tag)
+                   Assert.True(File.Exists("Est/Корзина/1.0"))
+                   main.TreeDB.SelectedNode = binned
+                   UI.Answer(DialogResult.Yes)
+                   main.MUnDel.PerformClick()
+                   Assert.Equal({"Смета"}, Names(main.TreeDB.Nodes(0).Nodes))
+                   Assert.True(File.Exists("Est/Мои сметы/1.0"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CopyAndPasteMakesANumberedCopy()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   main.TreeDB.SelectedNode = est
+                   main.MCopy.PerformClick()
+                   main.TreeDB.SelectedNode = main.TreeDB.Nodes(0)
+                   UI.Answer(DialogResult.Yes)
+                   main.MPaste.PerformClick()
+                   Assert.Equal({"Смета", "(копия) Смета2"}, Names(main.TreeDB.Nodes(0).Nodes))
+                   Assert.True(File.Exists("Est/Мои сметы/2.0"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsNodesByBothWordsToTheEnd()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Ремонт кровли")
+                   Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Ремонт фасада")
+                   UI.Press(main.tBar, main.BtnFind)
+                   main.tNaim1.Text = "ремонт"
+                   main.tNaim2.Text = "фасад"
+                   main.BtnStart.PerformClick()
+                   Assert.Equal("Ремонт фасада", main.TreeDB.SelectedNode.Text)
+                   main.BtnStart.PerformClick()
+                   Assert.Equal("Достигнут конец списка.", UI.Messages.Last())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecalculationStaysRefused()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   main.mReg.Checked = True
+                   Assert.True(main.BtnDo.Visible)
+                   main.BtnDo.PerformClick()
+                   Assert.Equal("Пересчет доступен только в полной версии!", UI.Messages.Last())
+                   Assert.False(main.mReg.Checked)
+               End Sub)
+    End Sub
+End Class
