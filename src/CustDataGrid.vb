@@ -5,6 +5,19 @@ Public Class CustDataGrid
     Private Const WM_HSCROLL As Integer = &H114
 
     ''' <summary>
+    ''' The current row as the code reads it: -1 while the list is empty, where Mono's grid says 0.
+    ''' </summary>
+    Public Shadows Property CurrentRowIndex() As Integer
+        Get
+            If Not Me.DataSource Is Nothing AndAlso Me.BindingContext(Me.DataSource, Me.DataMember).Count = 0 Then Return -1
+            Return MyBase.CurrentRowIndex
+        End Get
+        Set(ByVal value As Integer)
+            MyBase.CurrentRowIndex = value
+        End Set
+    End Property
+
+    ''' <summary>
     ''' Handles Delete, Shift+Delete and Ctrl+Delete only when a row is selected; other keys go to
     ''' the base grid.
     ''' </summary>

@@ -193,7 +193,7 @@ Public Class frmBBFin
     Private Sub Position_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim x As CurrencyManager
         If DgPF.Visible AndAlso DgPF.CurrentRowIndex <> -1 Then
-            DgPF.EndEdit(Nothing, DgPF.CurrentRowIndex, False)
+            DgPF.EndEdit(CurrentColumn(DgPF), DgPF.CurrentRowIndex, False)
             DgPF.CurrentRowIndex = DgPF.CurrentRowIndex
             DgPF(DgPF.CurrentRowIndex, 0) = False
             DgPF.CurrentCell = New DataGridCell(DgPF.CurrentRowIndex, 1)
@@ -337,11 +337,11 @@ Public Class frmBBFin
     Private Sub TreeIzm(ByVal selNode As TreeNode)
         Dim x As BindingManagerBase
         If DgBBF.Visible AndAlso DgBBF.CurrentRowIndex <> -1 Then
-            DgBBF.EndEdit(Nothing, DgBBF.CurrentRowIndex, False)
+            DgBBF.EndEdit(CurrentColumn(DgBBF), DgBBF.CurrentRowIndex, False)
             DgBBF.CurrentRowIndex = DgBBF.CurrentRowIndex
         End If
         If DgPF.Visible AndAlso DgPF.CurrentRowIndex <> -1 Then
-            DgPF.EndEdit(Nothing, DgPF.CurrentRowIndex, False)
+            DgPF.EndEdit(CurrentColumn(DgPF), DgPF.CurrentRowIndex, False)
             DgPF.CurrentRowIndex = DgPF.CurrentRowIndex
             DgPF(DgPF.CurrentRowIndex, 0) = False
             DgPF.CurrentCell = New DataGridCell(DgPF.CurrentRowIndex, 1)
@@ -755,7 +755,7 @@ Public Class frmBBFin
             b1 = 1 'строка коду
             If DgPF.Visible AndAlso Not DgPF.DataSource Is Nothing Then 'вставка поправок
                 If DgPF.CurrentRowIndex <> -1 Then
-                    DgPF.EndEdit(Nothing, DgPF.CurrentRowIndex, False)
+                    DgPF.EndEdit(CurrentColumn(DgPF), DgPF.CurrentRowIndex, False)
                     DgPF.CurrentRowIndex = DgPF.CurrentRowIndex
                     DgPF.CurrentCell = New DataGridCell(0, 1)
                     DgPF.CurrentRowIndex = 0
@@ -827,7 +827,7 @@ Public Class frmBBFin
                 vi.RowFilter = ""
             End If
             frmM.DgLsm(rowindex0 + 1, 5) = 1 'замечание
-            frmM.DgLsm.EndEdit(Nothing, frmM.DgLsm.CurrentRowIndex, False)
+            frmM.DgLsm.EndEdit(CurrentColumn(frmM.DgLsm), frmM.DgLsm.CurrentRowIndex, False)
             frmM.DgLsm.CurrentCell = New DataGridCell(rowindex0 + b1, 1)
             frmM.DgLsm.CurrentRowIndex = rowindex0 + b1
             If Val(RFreg) <> frmM.Reg.SelectedValue Then

@@ -138,7 +138,7 @@ Public Class frmBook
     Private Sub Position_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim bm As BindingManagerBase
         If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then
-            DgP.EndEdit(Nothing, DgP.CurrentRowIndex, False)
+            DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
             DgP.CurrentRowIndex = DgP.CurrentRowIndex
             ' The current row's checkbox in DgP is cleared before the reload.
             DgP.Item(DgP.CurrentRowIndex, 0) = False
@@ -323,11 +323,11 @@ Public Class frmBook
         Dim sTypeShifr, sPart, sNomer, nomB As Byte
         Dim sShifr As Short
         If Me.DgBB.Visible AndAlso Me.DgBB.CurrentRowIndex <> -1 Then
-            DgBB.EndEdit(Nothing, DgBB.CurrentRowIndex, False)
+            DgBB.EndEdit(CurrentColumn(DgBB), DgBB.CurrentRowIndex, False)
             DgBB.CurrentRowIndex = DgBB.CurrentRowIndex
         End If
         If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then
-            DgP.EndEdit(Nothing, DgP.CurrentRowIndex, False)
+            DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
             DgP.CurrentRowIndex = DgP.CurrentRowIndex
             DgP.Item(DgP.CurrentRowIndex, 0) = False
             DgP.CurrentCell = New DataGridCell(DgP.CurrentRowIndex, 1)
@@ -936,7 +936,7 @@ Public Class frmBook
                     If Me.DgP.CurrentRowIndex <> -1 Then
                         ' The pending checkbox edit is committed first, otherwise the box the user
                         ' ticked last may not be seen by the RowFilter below.
-                        DgP.EndEdit(Nothing, DgP.CurrentRowIndex, False)
+                        DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
                         DgP.CurrentRowIndex = DgP.CurrentRowIndex
                         DgP.CurrentCell = New DataGridCell(0, 1)
                         DgP.CurrentRowIndex = 0
@@ -1075,7 +1075,7 @@ Public Class frmBook
                 ' Column 5 is set on the row just past the old current position. With no current
                 ' row, nRow is -1, so that is row 0.
                 frmM.DgLsm.Item(nRow + 1, 5) = 1
-                frmM.DgLsm.EndEdit(Nothing, frmM.DgLsm.CurrentRowIndex, False)
+                frmM.DgLsm.EndEdit(CurrentColumn(frmM.DgLsm), frmM.DgLsm.CurrentRowIndex, False)
                 ' The cursor moves dmD rows past the old current row. That is the last line added
                 ' when the estimate is shown in nom order.
                 frmM.DgLsm.CurrentCell = New DataGridCell(nRow + dmD, 1)

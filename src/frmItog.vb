@@ -232,11 +232,11 @@ Public Class frmItog
         ' The pending cell edit must be committed before TIt is compared with oldTit, so the last
         ' typed value is counted. The guard avoids using row index -1 on an empty view.
         If dvPr.Count > 0 Then
-            dgPr.EndEdit(Nothing, dgPr.CurrentRowIndex, False)
+            dgPr.EndEdit(CurrentColumn(dgPr), dgPr.CurrentRowIndex, False)
             dgPr.CurrentRowIndex = dgPr.CurrentRowIndex
         End If
         If dvDop.Count > 0 Then
-            dgDop.EndEdit(Nothing, dgDop.CurrentRowIndex, False)
+            dgDop.EndEdit(CurrentColumn(dgDop), dgDop.CurrentRowIndex, False)
             dgDop.CurrentRowIndex = dgDop.CurrentRowIndex
         End If
 

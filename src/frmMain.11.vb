@@ -418,7 +418,7 @@ Partial Public Class frmMain
 
     Private Sub LsmItog(ByVal filtr As Short)
         Dim dr As Object
-        If cm.Position <> -1 Then
+        If DgLsm.CurrentRowIndex <> -1 Then
             ' Grid columns 9 to 11 are read by position, so the table style's column order must
             ' not change.
             St1.Text = DgLsm.Item(DgLsm.CurrentRowIndex, 9)

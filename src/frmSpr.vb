@@ -230,7 +230,7 @@ Public Class frmSpr
         If mdv.Count > 0 Then
             ' These two lines push the pending cell edit and row edit into the DataTable. Without
             ' them, the last edit would be missed by GetChanges.
-            dg.EndEdit(Nothing, dg.CurrentRowIndex, False)
+            dg.EndEdit(CurrentColumn(dg), dg.CurrentRowIndex, False)
             dg.CurrentRowIndex = dg.CurrentRowIndex
         End If
 

@@ -25,6 +25,14 @@ Module modPublicVar
     ' Writes ds to fp as XML.
     ds.WriteXml(fp)
   End Sub
+  ''' <summary>
+  ''' The column style of the grid's current cell, to end its edit with EndEdit: Mono's DataGrid
+  ''' needs the column, where .NET's ends whatever is being edited when it is given Nothing.
+  ''' </summary>
+  Public Function CurrentColumn(ByVal dg As DataGrid) As DataGridColumnStyle
+    Dim cm As CurrencyManager = dg.BindingContext(dg.DataSource, dg.DataMember)
+    Return dg.TableStyles(CType(cm.List, ComponentModel.ITypedList).GetListName(Nothing)).GridColumnStyles(dg.CurrentCell.ColumnNumber)
+  End Function
   Public Sub PrintSm(ByVal ds As DataSet, ByVal no As String)
       ' NaimObject is shared state, set before the report form is created and shown so it is
       ' already in place by then.

@@ -54,14 +54,28 @@ Namespace Global.System.Data.OleDb
 
         Public Function Fill(ByVal dataTable As DataTable) As Integer
             Using cn As SqliteConnection = Open(), da As SqliteDataAdapter = Adapter(cn)
-                Return da.Fill(dataTable)
+                Dim rows As DataTable = dataTable.Clone()
+                da.Fill(rows)
+                ' Rows go in one by one, so that the views and grids bound to the table see each
+                ' one added, as they do with Jet's provider.
+                For Each c As DataColumn In rows.Columns
+                    If Not dataTable.Columns.Contains(c.ColumnName) Then dataTable.Columns.Add(c.ColumnName, c.DataType)
+                Next
+                For Each r As DataRow In rows.Rows
+                    Dim nr As DataRow = dataTable.NewRow()
+                    For Each c As DataColumn In rows.Columns
+                        nr(c.ColumnName) = r(c)
+                    Next
+                    dataTable.Rows.Add(nr)
+                    nr.AcceptChanges()
+                Next
+                Return rows.Rows.Count
             End Using
         End Function
 
         Public Function Fill(ByVal dataSet As DataSet, ByVal srcTable As String) As Integer
-            Using cn As SqliteConnection = Open(), da As SqliteDataAdapter = Adapter(cn)
-                Return da.Fill(dataSet, srcTable)
-            End Using
+            If Not dataSet.Tables.Contains(srcTable) Then dataSet.Tables.Add(srcTable)
+            Return Fill(dataSet.Tables(srcTable))
         End Function
 
         Private Function Open() As SqliteConnection

@@ -1,0 +1,70 @@
+Public Class BookTests
+    ''' <summary>Opens the book and selects the path of node texts' indexes from the part down.</summary>
+    Private Function Browse(ByVal main As frmMain, ByVal ParamArray path As Integer()) As frmBook
+        UI.Press(main.tBar, main.BtnBook)
+        Dim book As frmBook = modPublicVar.frmBB
+        Dim nodes As TreeNodeCollection = book.TreeBB.Nodes
+        For Each i As Integer In path
+            book.TreeBB.SelectedNode = nodes(i)
+            nodes(i).Expand()
+            Application.DoEvents()
+            nodes = nodes(i).Nodes
+        Next
+        Return book
+    End Function
+
+    ''' <summary>A mouse click in the middle of a grid's cell.</summary>
+    Private Sub Click(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
+        Application.DoEvents()
+        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        For Each name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGrid).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {e})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub BrowsingAPartGrowsTheTreeAndListsChildren()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 0, 1, 0, 0)
+                   Assert.Equal({"Ленточные фундаменты"}, book.ListBB.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+                   Assert.Equal({"Земляные работы", "Бетонные работы"}, book.TreeBB.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+                   ' Part 3 lists its analogue groups directly.
+                   book.TreeBB.SelectedNode = book.TreeBB.Nodes(2)
+                   Assert.Equal({"T1.1", "T2.1", "T3.2"}, book.ListBB.Items.Cast(Of ListViewItem).Select(Function(i) CStr(i.Tag)).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub IndicatorWithACheckedCorrectionIsInsertedIntoTheOpenEstimate()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   Estimates.Open(main, est)
+                   Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
+                   Assert.Equal(3, CType(book.DgBB.DataSource, DataTable).Rows.Count)
+                   Assert.True(book.DgP.Visible)
+                   ' The user picks the first indicator, then clicks the first correction's check box.
+                   Click(book.DgBB, 0, 6)
+                   Click(book.DgP, 0, 0)
+                   Assert.Equal(True, book.DgP(0, 0))
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   Assert.Equal("Выбранная позиция вставлена!", UI.Messages.Last())
+                   Dim lines As DataRow() = main.mdsSm.Tables("sm").Select("", "nom")
+                   Assert.Equal({"1.0101001-01", "1.0101001-01/1"}, lines.Select(Function(r) CStr(r("p"))).ToArray())
+                   Assert.Equal({CObj(1S), 2S}, lines.Select(Function(r) r("m")).ToArray())
+                   Assert.Equal(120.0, lines(0)("e2"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InsertWithoutAnOpenEstimateIsRefused()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   Assert.Equal("Для вставки позиций откройте смету!", UI.Messages.Last())
+               End Sub)
+    End Sub
+End Class
