@@ -189,6 +189,7 @@ Partial Public Class frmMain
         cs.HeaderText = "Кол - во"
         cs.Width = 60
         DirectCast(cs, FormattableTextBoxColumn).TextBox.ContextMenu = ConSm
+        AddHandler DirectCast(cs, FormattableTextBoxColumn).TextBox.Validating, AddressOf kol_Validating
         AddHandler DirectCast(cs, FormattableTextBoxColumn).SetCellFormat, AddressOf FormatGridRow
         DataGridTableStyle1.GridColumnStyles.Add(cs)
 

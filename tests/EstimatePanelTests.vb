@@ -1,0 +1,122 @@
+Public Class EstimatePanelTests
+    ''' <summary>A new estimate in "Мои сметы", open in its panel.</summary>
+    Private Function OpenNew(ByVal main As frmMain) As TreeNode
+        Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+        Estimates.Open(main, est)
+        Return est
+    End Function
+
+    ''' <summary>Types a line into the section's grid: name, quantity, work and materials.</summary>
+    Private Sub TypeLine(ByVal main As frmMain, ByVal row As Integer, ByVal name As String, ByVal k As Double, ByVal e2 As Double, ByVal e3 As Double)
+        main.DgLsm.CurrentCell = New DataGridCell(row, 3)
+        Application.DoEvents()
+        main.DgLsm(row, 3) = name
+        main.BindingContext(main.DgLsm.DataSource).EndCurrentEdit()
+        main.DgLsm(row, 5) = k
+        main.DgLsm(row, 7) = e2
+        main.DgLsm(row, 8) = e3
+        main.BindingContext(main.DgLsm.DataSource).EndCurrentEdit()
+    End Sub
+
+    <Fact>
+    Public Sub OpenShowsTheEstimateAndHidesTheTree()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   Assert.True(main.PanLsm.Visible)
+                   Assert.False(main.TreeDB.Visible)
+                   Assert.Equal("Смета", main.TNaimLsm.Text)
+                   Assert.Equal("Подрядные работы", main.Vid.Text)
+                   Assert.Equal("Новый раздел", main.Razdel.Text)
+                   Assert.Equal("0", main.Sum1.Text)
+                   Assert.Equal(New Date(2008, 12, 31), main.DT1R.MaxDate)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TypedLineIsComputedAndTotalled()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   Dim line As DataRow = main.mdsSm.Tables("sm").Rows(0)
+                   Assert.Equal({CObj(1S), 1S, 150.0, 200L, 100L, 300L}, {line("nom"), line("R"), line("e1"), line("s2"), line("s3"), line("s1")})
+                   Assert.Equal("300", main.Sum1.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QuantityThatIsNotANumberIsRefused()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   main.DgLsm.CurrentCell = New DataGridCell(0, 5)
+                   Dim box As TextBox = CType(main.DgLsm.TableStyles("sm").GridColumnStyles("k"), DataGridTextBoxColumn).TextBox
+                   box.Text = "два"
+                   Dim e As New ComponentModel.CancelEventArgs
+                   GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, New Object() {e})
+                   Assert.True(e.Cancel)
+                   Assert.StartsWith("Значение количества неверно.", UI.Messages.Last())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewSectionTakesTheNextNumberAndItsIndex()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   UI.Press(main.tBar, main.BtnNew)
+                   Assert.Equal("2", main.RNomer.Text)
+                   main.RNaim.SelectedIndex = 1
+                   main.DT1R.Value = New Date(2008, 1, 1)
+                   main.DT2R.Value = New Date(2008, 3, 1)
+                   main.BtnYes.PerformClick()
+                   Dim added As DataRow = main.mdsSm.Tables("rr").Rows.Cast(Of DataRow).Single(Function(r) CInt(r("R")) = 2)
+                   Assert.Equal("Фундаменты", added("Rn"))
+                   Assert.Equal(1.01, CDbl(added("i")), 3)
+                   ' A section number that is taken is refused.
+                   main.Razdel.SelectedIndex = 1
+                   UI.Press(main.tBar, main.BtnEdit)
+                   main.RNomer.Text = "1"
+                   main.BtnYes.PerformClick()
+                   Assert.StartsWith("Раздел с таким номером уже есть!", UI.Messages.Last())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheEstimateAndItsTotalIntoTheFolder()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Press(main.tBar, main.BtnSave)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/1.0")
+                   Assert.Equal("Кладка стен", ds.Tables("sm").Rows(0)("n"))
+                   Assert.Equal("300", ds.Tables("Lsm").Rows(0)("S1"))
+                   Dim info As New DataSet
+                   info.ReadXml("Est/Мои сметы/info.x")
+                   Assert.Equal("300", info.Tables(0).Rows(0)("S1"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CloseWithChangesAsksAndCancelStays()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Answer(DialogResult.Cancel)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Assert.Equal("Сохранить изменения в смете?", UI.Messages.Last())
+                   Assert.True(main.PanLsm.Visible)
+                   UI.Answer(DialogResult.No)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Assert.False(main.PanLsm.Visible)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/1.0")
+                   Assert.False(ds.Tables.Contains("sm"))
+               End Sub)
+    End Sub
+End Class
