@@ -296,6 +296,9 @@ Public Class frmItog
     ''' </summary>
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim tb As TextBox = CType(sender, TextBox)
+        ' Closing the window on Mono validates the grids' hidden cell editors too, which hold no
+        ' value being typed.
+        If Not tb.Visible Then Exit Sub
         tb.Text = tb.Text.Replace(".", ",")
         If Not IsNumeric(tb.Text) Then
             MessageBox.Show("Значение неверно." & vbCrLf & "Допускается использование символов '0123456789,'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)

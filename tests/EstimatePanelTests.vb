@@ -119,4 +119,34 @@ Public Class EstimatePanelTests
                    Assert.False(ds.Tables.Contains("sm"))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TotalsWindowAddsTemporaryBuildingsAndVatIntoTheCharges()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   Dim total As String = Nothing
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 itog.Vrem.SelectedIndex = 0
+                                 itog.BtnDop.PerformClick()
+                                 total = itog.TIt.Text
+                                 UI.Handle(itog, "BtnOk_Click")
+                             End Sub)
+                   UI.Answer(Sub(f)
+                                 Dim add As frmAddKf = CType(f, frmAddKf)
+                                 Dim vat As Integer = add.ChLB.FindStringExact("НДС")
+                                 add.ChLB.SelectedIndex = vat
+                                 add.ChLB.SetItemChecked(vat, True)
+                                 add.BtnOkAdd.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   ' 300 with 1.8 % for temporary buildings is 305, and 18 % VAT on it 55 more.
+                   Assert.Equal("360", total)
+                   Dim dn As DataRow() = main.mdsSm.Tables("dn").Select("", "kk")
+                   Assert.Equal({CObj(0S), 1S, "Жилые и общественные здания", 1.8, 5L}, {dn(0)("kk"), dn(0)("k"), dn(0)("n"), dn(0)("pr"), dn(0)("s")})
+                   Assert.Equal({CObj(2S), 4S, "НДС", 18.0, 55L}, {dn(1)("kk"), dn(1)("k"), dn(1)("n"), dn(1)("pr"), dn(1)("s")})
+               End Sub)
+    End Sub
 End Class

@@ -96,6 +96,16 @@ Public Module UI
         ready.WaitOne()
     End Sub
 
+    Private Sub Reply(ByVal f As Form, ByVal answer As Action(Of Form))
+        Try
+            answer(f)
+        Catch ex As Exception
+            Console.Error.WriteLine(ex)
+            Messages.Add(ex.ToString)
+            f.DialogResult = DialogResult.Cancel
+        End Try
+    End Sub
+
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Visible Then
@@ -105,12 +115,9 @@ Public Module UI
                 Dim isBox As Boolean = f.GetType().Name = "MessageBoxForm"
                 If isBox Then Messages.Add(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f).ToString)
                 If answers.Count > 0 Then
-                    Try
-                        answers.Dequeue()(f)
-                    Catch ex As Exception
-                        Messages.Add(ex.ToString)
-                        f.DialogResult = DialogResult.Cancel
-                    End Try
+                    ' Answered from the message loop, not inside this tick, so that a dialog the
+                    ' answer opens is answered in turn.
+                    marshal.BeginInvoke(New Action(Of Form, Action(Of Form))(AddressOf Reply), f, answers.Dequeue())
                 Else
                     f.DialogResult = If(isBox, DialogResult.OK, DialogResult.Cancel)
                 End If
