@@ -5,7 +5,8 @@ Public Class CustDataGrid
     Private Const WM_HSCROLL As Integer = &H114
 
     ''' <summary>
-    ''' The current row as the code reads it: -1 while the list is empty, where Mono's grid says 0.
+    ''' The current row as the code uses it: -1 while the list is empty, where Mono's grid says 0;
+    ''' setting it ends the edit of the row, which Mono's grid leaves open.
     ''' </summary>
     Public Shadows Property CurrentRowIndex() As Integer
         Get
@@ -14,6 +15,7 @@ Public Class CustDataGrid
         End Get
         Set(ByVal value As Integer)
             MyBase.CurrentRowIndex = value
+            Me.BindingContext(Me.DataSource, Me.DataMember).EndCurrentEdit()
         End Set
     End Property
 

@@ -277,6 +277,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim t As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
+        ' Closing the window on Mono validates the grid's hidden cell editor too.
+        If Not t.Visible Then Exit Sub
         ' Column 5 is "k" (quantity) in the "sm" style built in makeDGStyle. Adding or reordering
         ' columns there shifts this index.
         If DgLsm.CurrentCell.ColumnNumber <> 5 Then Exit Sub

@@ -289,6 +289,9 @@ Public Class frmSpr
 
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim tb As TextBox = CType(sender, TextBox)
+        ' Closing the window on Mono validates the grid's hidden cell editors too, which hold no
+        ' value being typed.
+        If Not tb.Visible Then Exit Sub
 
         ' A point is turned into a comma so that either separator passes IsNumeric under a
         ' comma-decimal culture. Empty text fails the check and keeps focus in the cell.

@@ -15,13 +15,14 @@ Public Module UI
     Public Sub Run(ByVal body As Action)
         If uiThread Is Nothing Then Start()
         Dim err As Exception = Nothing
-        marshal.Invoke(New MethodInvoker(Sub()
-                                             Try
-                                                 body()
-                                             Catch ex As Exception
-                                                 err = ex
-                                             End Try
-                                         End Sub))
+        Dim done As IAsyncResult = marshal.BeginInvoke(New MethodInvoker(Sub()
+                                                                            Try
+                                                                                body()
+                                                                            Catch ex As Exception
+                                                                                err = ex
+                                                                            End Try
+                                                                        End Sub))
+        If Not done.AsyncWaitHandle.WaitOne(120000) Then Throw New TimeoutException(String.Join(vbLf, Messages))
         If Not err Is Nothing Then Throw New Exception(String.Join(vbLf, Messages) & vbLf & err.ToString, err)
     End Sub
 

@@ -1,0 +1,56 @@
+Public Class ServiceTests
+    <Fact>
+    Public Sub AboutShowsTheProgramsRegion()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim region As String = Nothing
+                   UI.Answer(Sub(f)
+                                 region = CType(f, frmAbout).LReg.Text
+                                 f.Close()
+                             End Sub)
+                   main.MenuAbout.PerformClick()
+                   Assert.Equal("Регион РФ: 65 - Сахалинская область", region)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewRowOfAListGetsTheNextKeyAndIsWrittenOnClosing()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   UI.Answer(Sub(f)
+                                 Dim spr As frmSpr = CType(f, frmSpr)
+                                 Dim rows As Integer = CType(spr.dg.DataSource, DataView).Count
+                                 spr.dg.CurrentCell = New DataGridCell(rows, 1)
+                                 Application.DoEvents()
+                                 spr.dg(rows, 1) = "Кровельные работы"
+                                 spr.Close()
+                             End Sub)
+                   main.MenuRazd.PerformClick()
+                   Dim ds As New DataSet
+                   ds.ReadXmlSchema("Est/dsSpr.xsd")
+                   ds.ReadXml("Est/SprRazdel.x")
+                   Dim added As DataRow = ds.Tables("SprRazdel").Rows.Cast(Of DataRow).Last()
+                   Assert.Equal({CObj(6), "Кровельные работы"}, added.ItemArray)
+                   Assert.Equal(6, ds.Tables(5).Rows(0)("i"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VatAndCoefficientsOf2008CannotBeDeleted()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   For Each item As MenuItem In {main.MenuRezerv, main.MenuKoef}
+                       UI.Answer(Sub(f)
+                                     Dim spr As frmSpr = CType(f, frmSpr)
+                                     Dim view As DataView = CType(spr.dg.DataSource, DataView)
+                                     Dim row As Integer = If(item Is main.MenuRezerv, view.Count - 1, 0)
+                                     spr.dg.Select(row)
+                                     spr.dg.PreProcessMessage(New Message() With {.Msg = &H100, .WParam = New IntPtr(Keys.Delete)})
+                                     spr.Close()
+                                 End Sub)
+                       item.PerformClick()
+                   Next
+                   Assert.Equal({"НДС удалять нельзя!", "Коэффициенты на 2008 г. удалять нельзя!"}, UI.Messages.ToArray())
+               End Sub)
+    End Sub
+End Class
