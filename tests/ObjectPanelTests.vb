@@ -1,0 +1,61 @@
+Public Class ObjectPanelTests
+    <Fact>
+    Public Sub FreedEstimateReturnsToTheFolderOnSaving()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.ObjectWithTwoEstimates(main)
+                   main.DgSmeta.CurrentRowIndex = 0
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnFree)
+                   Assert.Equal({"Оборудование школы"}, main.mdsSm.Tables("OsmStroki").Select().Select(Function(r) CStr(r("Naim"))).ToArray())
+                   UI.Press(main.tBar, main.BtnSave)
+                   Dim folder As TreeNode = main.TreeDB.Nodes(0)
+                   Assert.Contains("Общестроительные работы", folder.Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag).StartsWith("L")).Select(Function(n) n.Text))
+                   Dim info As New DataSet
+                   info.ReadXmlSchema("Est/dsFol.xsd")
+                   info.ReadXml("Est/Мои сметы/info.x")
+                   Dim freed As DataRow = info.Tables(0).Rows.Cast(Of DataRow).Single(Function(r) r("Naim") = "Общестроительные работы")
+                   Assert.Equal(0, CInt(freed("Tip")))
+                   Assert.True(File.Exists("Est/Мои сметы/" & freed("Nomer").ToString & ".0"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SummaryEstimateAddsTheChargesToTheTotals()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.ObjectWithTwoEstimates(main)
+                   For Each dr As DataRow In main.mdsSm.Tables("dn").Rows
+                       dr("s") = If(CInt(dr("v")) Mod 10 = 0, 100, 50)
+                   Next
+                   Dim total As String = Nothing
+                   UI.Answer(Sub(f)
+                                 total = CType(f, frmSvod).TIt.Text
+                                 f.Close()
+                             End Sub)
+                   main.BtnKf.PerformClick()
+                   Assert.Equal("150", total)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CloseWithChangesAsksAndCancelStays()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.ObjectWithTwoEstimates(main)
+                   main.DgSmeta.CurrentRowIndex = 0
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnFree)
+                   UI.Answer(DialogResult.Cancel)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Assert.Equal("Сохранить изменения в объекте?", UI.Messages.Last())
+                   Assert.True(main.PanSm.Visible)
+                   UI.Answer(DialogResult.No)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Assert.False(main.PanSm.Visible)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/1.O")
+                   Assert.Equal(2, ds.Tables("OsmStroki").Rows.Count)
+               End Sub)
+    End Sub
+End Class
