@@ -10,7 +10,7 @@ CREATE TABLE poprav_0 (shifr TINYINT, nomer TINYINT, n_tab SMALLINT, kod INT, n_
 CREATE TABLE poprav_analog (kod_analog SMALLINT, kod9 SMALLINT, obosn VARCHAR(20), o_name VARCHAR(255));
 CREATE TABLE poprav_analog_0 (kod_analog SMALLINT, kod9 SMALLINT, objem DOUBLE, plos DOUBLE, poset DOUBLE);
 CREATE TABLE slova (part TINYINT, shifr TINYINT, nomer TINYINT, n_tab SMALLINT, sl VARCHAR(100));
-CREATE TABLE analogi (nomer TINYINT, kod_analog SMALLINT, opis_plos VARCHAR(100), poset VARCHAR(100), objem VARCHAR(100), plos VARCHAR(100), tip VARCHAR(100));
+CREATE TABLE analogi (nomer TINYINT, kod_analog SMALLINT, opis_plos VARCHAR(100), poset VARCHAR(100), objem VARCHAR(100), plos VARCHAR(100), tip TINYINT);
 CREATE TABLE analogi_opis (nomer TINYINT, kod_analog SMALLINT, npp SMALLINT, n_opis VARCHAR(100), opis VARCHAR(255));
 CREATE TABLE u_opis (nomer TINYINT, n_tab SMALLINT, opis VARCHAR(1000));
 INSERT INTO regions VALUES (50, 'Московская область');
@@ -108,7 +108,7 @@ INSERT INTO obosn VALUES (3, 1, 1, 1, 2, '3.0101001-02', 'Стоимость н�
 INSERT INTO obosn_0 VALUES (3, 1, 1, 1, 2, 18000, 0);
 INSERT INTO obosn VALUES (3, 1, 1, 1, 3, '3.0101001-03', 'Стоимость на 1 посещение', 'посещение');
 INSERT INTO obosn_0 VALUES (3, 1, 1, 1, 3, 27000, 0);
-INSERT INTO analogi VALUES (1, 1, 'Общая площадь, м2', '1200', '4000', '900', 'Кирпичный');
+INSERT INTO analogi VALUES (1, 1, 'Общая площадь, м2', '4000', '12000', '900', 1);
 INSERT INTO analogi_opis VALUES (1, 1, 1, 'Фундаменты', 'Ленточные железобетонные');
 INSERT INTO analogi_opis VALUES (1, 1, 2, 'Стены', 'Кирпичные');
 INSERT INTO poprav_analog VALUES (1, 1, '3.0101001-01', 'Фундаменты');
@@ -121,7 +121,7 @@ INSERT INTO obosn VALUES (3, 1, 1, 2, 2, '3.0101002-02', 'Стоимость н�
 INSERT INTO obosn_0 VALUES (3, 1, 1, 2, 2, 16000, 0);
 INSERT INTO obosn VALUES (3, 1, 1, 2, 3, '3.0101002-03', 'Стоимость на 1 посещение', 'посещение');
 INSERT INTO obosn_0 VALUES (3, 1, 1, 2, 3, 24000, 0);
-INSERT INTO analogi VALUES (1, 2, 'Общая площадь, м2', '2400', '8000', '1800', 'Кирпичный');
+INSERT INTO analogi VALUES (1, 2, 'Общая площадь, м2', '8000', '24000', '1800', 1);
 INSERT INTO analogi_opis VALUES (1, 2, 1, 'Фундаменты', 'Ленточные железобетонные');
 INSERT INTO analogi_opis VALUES (1, 2, 2, 'Стены', 'Кирпичные');
 INSERT INTO poprav_analog VALUES (2, 1, '3.0101002-01', 'Фундаменты');
@@ -134,6 +134,6 @@ INSERT INTO obosn VALUES (3, 1, 2, 3, 2, '3.0102003-02', 'Стоимость н�
 INSERT INTO obosn_0 VALUES (3, 1, 2, 3, 2, 24000, 0);
 INSERT INTO obosn VALUES (3, 1, 2, 3, 3, '3.0102003-03', 'Стоимость на 1 посещение', 'посещение');
 INSERT INTO obosn_0 VALUES (3, 1, 2, 3, 3, 36000, 0);
-INSERT INTO analogi VALUES (2, 3, 'Общая площадь, м2', '3600', '12000', '2700', 'Кирпичный');
+INSERT INTO analogi VALUES (2, 3, 'Общая площадь, м2', '12000', '36000', '2700', 2);
 INSERT INTO analogi_opis VALUES (2, 3, 1, 'Фундаменты', 'Ленточные железобетонные');
 INSERT INTO analogi_opis VALUES (2, 3, 2, 'Стены', 'Кирпичные');

@@ -67,4 +67,77 @@ Public Class BookTests
                    Assert.Equal("Для вставки позиций откройте смету!", UI.Messages.Last())
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TechnicalPartOpensTheSectionsPageFirst()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 0, 0, 0)
+                   Dim pages As New List(Of String)
+                   UI.Answer(Sub(f)
+                                 Dim tex As frmTex = CType(f, frmTex)
+                                 Assert.True(tex.MSb.Checked)
+                                 For Each name As String In {"SbPath", "ShifrPath", "VvedPath"}
+                                     pages.Add(CStr(GetType(frmTex).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(tex)))
+                                 Next
+                                 f.Close()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnTex)
+                   Assert.Equal({"1_1.htm", "1.htm", "o1.htm"}, pages.Select(Function(p) p.Substring(p.LastIndexOf("\") + 1)).ToArray())
+                   ' The pages lie in Xml; the file system here tells the case of letters apart.
+                   Assert.All(pages, Sub(p) Assert.True(File.Exists(p.Replace("\xml\", "\Xml\"))))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InformationShowsTheAnaloguesFigures()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 2, 0)
+                   Dim figures As String = Nothing
+                   UI.Answer(Sub(f)
+                                 figures = CType(f, frmInfo).TM.Text
+                                 f.Close()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnInfo)
+                   Assert.Equal("Общая площадь, м2: 4000", figures)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchByWordsShowsOnlyTheMatchingBranch()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main)
+                   UI.Answer(Sub(f)
+                                 Dim find As frmFind = CType(f, frmFind)
+                                 find.rbNaim.Checked = True
+                                 find.tNaim1.Text = "ГРУНТ"
+                                 find.tNaim2.Text = "экскаватор"
+                                 find.usl.SelectedIndex = 0
+                                 find.BtnOk.PerformClick()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnFindBB)
+                   Dim found As frmBBFin = modPublicVar.frmBBF
+                   Assert.True(found.Visible)
+                   Assert.Equal({"Земляные работы"}, found.TreeBBF.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchByAShortCodeIsRefused()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main)
+                   UI.Answer(Sub(f)
+                                 Dim find As frmFind = CType(f, frmFind)
+                                 find.rbShifr.Checked = True
+                                 find.tShifr.Text = "1.0"
+                                 find.BtnOk.PerformClick()
+                                 f.Close()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnFindBB)
+                   Assert.Equal("Уточните шифр поиска!", UI.Messages.Last())
+               End Sub)
+    End Sub
 End Class
