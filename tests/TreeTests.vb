@@ -90,4 +90,39 @@ Public Class TreeTests
                    Assert.False(main.mReg.Checked)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub RenamingAnEstimateAsksAndWritesTheNewName()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   main.TreeDB.SelectedNode = est
+                   main.TNaim.SelectAll()
+                   main.TNaim.SelectedText = "Ремонт кровли"
+                   UI.Answer(DialogResult.Yes)
+                   main.BtnOk.PerformClick()
+                   Assert.Equal("Переименовать смету?", UI.Messages.Last())
+                   Assert.Equal("Ремонт кровли", est.Text)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/1.0")
+                   Assert.Equal("Ремонт кровли", ds.Tables("Lsm").Rows(0)("Naim"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TreeHidesAndShowsAndClosingAsks()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   main.BtnTree.Pushed = False
+                   UI.Press(main.tBar, main.BtnTree)
+                   Assert.False(main.TreeDB.Visible)
+                   main.BtnTree.Pushed = True
+                   UI.Press(main.tBar, main.BtnTree)
+                   Assert.True(main.TreeDB.Visible)
+                   UI.Answer(DialogResult.No)
+                   main.Close()
+                   Assert.Equal("Завершить работу?", UI.Messages.Last())
+                   Assert.True(main.Visible)
+               End Sub)
+    End Sub
 End Class
