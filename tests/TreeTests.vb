@@ -125,4 +125,16 @@ Public Class TreeTests
                    Assert.True(main.Visible)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SelectingAnEstimateShowsItsDetails()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Оборудование школы", 1)
+                   main.TreeDB.SelectedNode = main.TreeDB.Nodes(0)
+                   main.TreeDB.SelectedNode = est
+                   Assert.Equal({"Оборудование школы", "без номера", "Оборудование", "65 - Сахалинская область"}, {main.TNaim.Text, main.TNomer.Text, main.VidLsm.Text, main.Reg.Text})
+                   Assert.Equal("январь 2008", main.DT1.Text)
+               End Sub)
+    End Sub
 End Class
