@@ -179,6 +179,8 @@ Partial Public Class frmMain
     Private Sub FormatGridRow(ByVal sender As Object, ByVal e As DataGridFormatCellEventArgs)
         ' Selected rows keep the grid's own selection colours.
         If DgLsm.IsSelected(e.Row) Then Exit Sub
+        ' Mono repaints the rows of a list that is being emptied; such a row has nothing to format.
+        If e.Row >= BindingContext(DgLsm.DataSource).Count Then Exit Sub
         ' Column 0 holds the row type (1 or 2 marks special rows). The sign of column 9 picks the
         ' negative colouring.
         If ((DgLsm.Item(e.Row, 0) = 1 Or DgLsm.Item(e.Row, 0) = 2) And DgLsm.Item(e.Row, 9) > -1) Then

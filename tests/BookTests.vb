@@ -59,6 +59,26 @@ Public Class BookTests
     End Sub
 
     <Fact>
+    Public Sub DeletingAnIndicatorLineTakesItsCorrectionLines()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   Estimates.Open(main, est)
+                   Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
+                   Click(book.DgP, 0, 0)
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   book.BindingContext(book.DgBB.DataSource).Position = 1
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   main.DgLsm.CurrentRowIndex = 0
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnDel)
+                   Assert.Equal("Удалить выделенные записи?", UI.Messages.Last())
+                   Dim lines As DataRow() = main.mdsSm.Tables("sm").Select("", "nom")
+                   Assert.Equal({"1.0101001-02"}, lines.Select(Function(r) CStr(r("p"))).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub InsertWithoutAnOpenEstimateIsRefused()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()

@@ -149,4 +149,47 @@ Public Class EstimatePanelTests
                    Assert.Equal({CObj(2S), 4S, "НДС", 18.0, 55L}, {dn(1)("kk"), dn(1)("k"), dn(1)("n"), dn(1)("pr"), dn(1)("s")})
                End Sub)
     End Sub
+    <Fact>
+    Public Sub DeletingSectionsRemovesTheirLinesAndResetsTheLast()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Press(main.tBar, main.BtnNew)
+                   main.RNaim.SelectedIndex = 1
+                   main.BtnYes.PerformClick()
+                   main.Razdel.SelectedValue = 2S
+                   TypeLine(main, 0, "Бетонирование", 1, 10, 0)
+                   main.Razdel.SelectedValue = 1S
+                   UI.Answer(DialogResult.Yes)
+                   main.MDelR.PerformClick()
+                   Dim sections As Func(Of String()) = Function() main.mdsSm.Tables("rr").Select("").Select(Function(r) String.Join(" ", r("R"), r("Rn"))).ToArray()
+                   Dim lines As Func(Of String()) = Function() main.mdsSm.Tables("sm").Select("").Select(Function(r) CStr(r("n"))).ToArray()
+                   Assert.Equal({"2 Фундаменты"}, sections())
+                   Assert.Equal({"Бетонирование"}, lines())
+                   ' The last section is reset instead of deleted.
+                   UI.Answer(DialogResult.Yes)
+                   main.MSmDelR.PerformClick()
+                   Assert.Equal({"1 Новый раздел"}, sections())
+                   Assert.Empty(lines())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InsertedLineMovesTheNumbersAboveAndRenumberingClosesGaps()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   TypeLine(main, 1, "Штукатурка", 1, 10, 5)
+                   main.DgLsm.CurrentRowIndex = 0
+                   main.MSmIns.PerformClick()
+                   Dim numbers As Func(Of String()) = Function() main.mdsSm.Tables("sm").Select("", "nom").Select(Function(r) String.Join(" ", r("nom"), r("n"))).ToArray()
+                   Assert.Equal({"1 Кладка стен", "2 ", "3 Штукатурка"}, numbers())
+                   main.DgLsm(2, 1) = 7
+                   main.BindingContext(main.DgLsm.DataSource).EndCurrentEdit()
+                   main.MSmNom.PerformClick()
+                   Assert.Equal({"1 Кладка стен", "2 ", "3 Штукатурка"}, numbers())
+               End Sub)
+    End Sub
 End Class
