@@ -147,25 +147,26 @@ Public Class frmItog
         e.DrawFocusRectangle()
     End Sub
     Private Sub MAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MAdd.Click
-        ' Pressing Enter on the focused button runs BtnK_Click for this grid.
+        ' Pressing the focused button runs BtnK_Click for this grid (SendKeys reaches no window
+        ' on Mono without a window manager).
         BtnPr.Focus()
-        SendKeys.Send("{ENTER}")
+        BtnPr.PerformClick()
     End Sub
     Private Sub MDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MDel.Click
         If dgPr.CurrentRowIndex <> -1 Then
             dgPr.Select(dgPr.CurrentRowIndex)
             ' The grid handles Delete by removing the selected row, which raises Row_Deleted.
-            SendKeys.Send("{DELETE}")
+            dgPr.PreProcessMessage(Message.Create(dgPr.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero))
         End If
     End Sub
     Private Sub MAdd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MAdd2.Click
         BtnDop.Focus()
-        SendKeys.Send("{ENTER}")
+        BtnDop.PerformClick()
     End Sub
     Private Sub MDel2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MDel2.Click
         If dgDop.CurrentRowIndex <> -1 Then
             dgDop.Select(dgDop.CurrentRowIndex)
-            SendKeys.Send("{DELETE}")
+            dgDop.PreProcessMessage(Message.Create(dgDop.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero))
         End If
     End Sub
     Private Sub LoadData()

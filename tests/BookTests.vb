@@ -160,4 +160,61 @@ Public Class BookTests
                    Assert.Equal("Уточните шифр поиска!", UI.Messages.Last())
                End Sub)
     End Sub
+    <Fact>
+    Public Sub InformationOnAComplexShowsItsDescription()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 1, 0, 0, 0, 0, 0)
+                   Dim text As String = Nothing
+                   UI.Answer(Sub(f)
+                                 text = CType(f, frmInfo).TOpis.Text
+                                 f.Close()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnInfo)
+                   Assert.StartsWith("Комплекс включает кладку стен", text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchByCodeShowsTheGroupToInsertFromAndDescribe()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   Dim book As frmBook = Browse(main)
+                   UI.Answer(Sub(f)
+                                 Dim find As frmFind = CType(f, frmFind)
+                                 find.rbShifr.Checked = True
+                                 find.tShifr.Text = "1.0101001"
+                                 find.BtnOk.PerformClick()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnFindBB)
+                   Dim found As frmBBFin = modPublicVar.frmBBF
+                   Dim node As TreeNode = found.TreeBBF.Nodes(0)
+                   Do
+                       found.TreeBBF.SelectedNode = node
+                       node.Expand()
+                       Application.DoEvents()
+                       If node.Nodes.Count = 0 Then Exit Do
+                       node = node.Nodes(0)
+                   Loop
+                   Assert.Equal("Разработка грунта экскаватором в отвал", node.Text)
+                   UI.Press(found.TBarBBF, found.BtnInsBBF)
+                   Assert.Equal("Выбранная позиция вставлена!", UI.Messages.Last())
+                   Assert.Equal({"1.0101001-01"}, main.mdsSm.Tables("sm").Select("").Select(Function(r) CStr(r("p"))).ToArray())
+                   Dim pages As New List(Of String)
+                   UI.Answer(Sub(f)
+                                 pages.Add(CStr(GetType(frmTex).GetField("SbPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                 f.Close()
+                             End Sub)
+                   UI.Press(found.TBarBBF, found.BtnTexBBF)
+                   Assert.EndsWith("\1_1.htm", pages.Single())
+                   Dim text As String = Nothing
+                   UI.Answer(Sub(f)
+                                 text = CType(f, frmInfo).TOpis.Text
+                                 f.Close()
+                             End Sub)
+                   UI.Press(found.TBarBBF, found.BtnDop)
+                   Assert.StartsWith("Комплекс включает", text)
+               End Sub)
+    End Sub
 End Class

@@ -192,4 +192,33 @@ Public Class EstimatePanelTests
                    Assert.Equal({"1 Кладка стен", "2 ", "3 Штукатурка"}, numbers())
                End Sub)
     End Sub
+    <Fact>
+    Public Sub TotalsWindowMenuAddsAndDeletesACharge()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   Dim totals As New List(Of String)
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 itog.MAdd2.PerformClick()
+                                 totals.Add(itog.TIt.Text)
+                                 itog.dgDop.CurrentRowIndex = 0
+                                 UI.Answer(DialogResult.Yes)
+                                 itog.MDel2.PerformClick()
+                                 totals.Add(itog.TIt.Text)
+                                 UI.Handle(itog, "BtnOk_Click")
+                             End Sub)
+                   UI.Answer(Sub(f)
+                                 Dim add As frmAddKf = CType(f, frmAddKf)
+                                 add.ChLB.SelectedIndex = 0
+                                 add.ChLB.SetItemChecked(0, True)
+                                 add.BtnOkAdd.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal("Удалить выделенные записи?", UI.Messages.Last())
+                   Assert.NotEqual("300", totals(0))
+                   Assert.Equal("300", totals(1))
+               End Sub)
+    End Sub
 End Class

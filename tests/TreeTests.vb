@@ -137,4 +137,63 @@ Public Class TreeTests
                    Assert.Equal("январь 2008", main.DT1.Text)
                End Sub)
     End Sub
+    <Fact>
+    Public Sub DeletingFromTheBinAndAnEmptyFolderIsForGood()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim folder As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbP", "Архив")
+                   main.TreeDB.SelectedNode = Estimates.Create(main, folder, "rbLs", "Смета")
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnDel)
+                   Dim bin As TreeNode = main.TreeDB.Nodes(2)
+                   main.TreeDB.SelectedNode = bin.Nodes(0)
+                   UI.Answer(DialogResult.Yes)
+                   main.MDel.PerformClick()
+                   Assert.Equal("Вы хотите удалить - Смета из корзины." & vbLf & "Продолжить?", UI.Messages.Last())
+                   Assert.Empty(bin.Nodes)
+                   Assert.False(File.Exists("Est/Корзина/1.0"))
+                   main.TreeDB.SelectedNode = folder
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnDel)
+                   Assert.Equal({"Мои сметы", "Корзина"}, Names(main.TreeDB.Nodes))
+                   Assert.False(Directory.Exists("Est/Архив"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AFolderWithContentAndAnEstimateOfAnObjectAreNotDeleted()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim obj As TreeNode = Estimates.ObjectWithTwoEstimates(main)
+                   UI.Press(main.tBar, main.BtnClose)
+                   main.TreeDB.SelectedNode = obj.Nodes(0)
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnDel)
+                   Assert.Equal("Удаление сметы - " & obj.Nodes(0).Text & " невозможно." & vbLf & "Смета используется в объекте", UI.Messages.Last())
+                   main.TreeDB.SelectedNode = main.TreeDB.Nodes(0)
+                   UI.Press(main.tBar, main.BtnDel)
+                   Assert.Equal("Удаление папки - Мои сметы невозможно." & vbLf & "Папка содержит данные!", UI.Messages.Last())
+                   Assert.Equal(2, obj.Nodes.Count)
+                   Assert.True(Directory.Exists("Est/Мои сметы"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PastedObjectTakesItsEstimates()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim obj As TreeNode = Estimates.ObjectWithTwoEstimates(main)
+                   UI.Press(main.tBar, main.BtnClose)
+                   main.TreeDB.SelectedNode = obj
+                   main.MCopy.PerformClick()
+                   main.TreeDB.SelectedNode = main.TreeDB.Nodes(0)
+                   UI.Answer(DialogResult.Yes)
+                   main.MPaste.PerformClick()
+                   Dim copy As TreeNode = main.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text.StartsWith("(копия) Школа"))
+                   Assert.Equal(Names(obj.Nodes), Names(copy.Nodes))
+                   For Each est As TreeNode In copy.Nodes
+                       Assert.True(File.Exists("Est/Мои сметы/" & Mid(est.Tag, 2) & "." & Mid(copy.Tag, 2)))
+                   Next
+               End Sub)
+    End Sub
 End Class
