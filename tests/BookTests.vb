@@ -217,4 +217,26 @@ Public Class BookTests
                    Assert.StartsWith("Комплекс включает", text)
                End Sub)
     End Sub
+    <Fact>
+    Public Sub SearchWithoutMatchesSaysSoAndClosingReturnsToTheBook()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main)
+                   UI.Answer(Sub(f)
+                                 Dim find As frmFind = CType(f, frmFind)
+                                 find.rbNaim.Checked = True
+                                 find.tNaim1.Text = "асфальт"
+                                 find.usl.SelectedIndex = 0
+                                 find.BtnOk.PerformClick()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnFindBB)
+                   Dim found As frmBBFin = modPublicVar.frmBBF
+                   Assert.EndsWith("(Поиск не дал результатов.)", found.Text)
+                   ' Closing it shows the book and the search dialog again.
+                   UI.Answer(Sub(f) f.Close())
+                   found.Close()
+                   Assert.Null(modPublicVar.frmBBF)
+                   Assert.True(book.Visible)
+               End Sub)
+    End Sub
 End Class

@@ -196,4 +196,31 @@ Public Class TreeTests
                    Next
                End Sub)
     End Sub
+    <Fact>
+    Public Sub ObjectComesBackFromTheBinWholeNotByItsEstimates()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim obj As TreeNode = Estimates.ObjectWithTwoEstimates(main)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Dim estimateNames As String() = Names(obj.Nodes)
+                   main.TreeDB.SelectedNode = obj
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnDel)
+                   Dim binned As TreeNode = main.TreeDB.Nodes(1).Nodes(0)
+                   Assert.Equal(estimateNames, Names(binned.Nodes))
+                   main.TreeDB.SelectedNode = binned.Nodes(0)
+                   UI.Answer(DialogResult.Yes)
+                   main.MUnDel.PerformClick()
+                   Assert.Equal("Необходимо восстановить весь объект - Школа", UI.Messages.Last())
+                   main.TreeDB.SelectedNode = binned
+                   UI.Answer(DialogResult.Yes)
+                   main.MUnDel.PerformClick()
+                   Assert.Empty(main.TreeDB.Nodes(1).Nodes)
+                   Dim back As TreeNode = main.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Школа")
+                   Assert.Equal(estimateNames, Names(back.Nodes))
+                   For Each est As TreeNode In back.Nodes
+                       Assert.True(File.Exists("Est/Мои сметы/" & Mid(est.Tag, 2) & "." & Mid(back.Tag, 2)))
+                   Next
+               End Sub)
+    End Sub
 End Class

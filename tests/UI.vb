@@ -7,6 +7,7 @@ Public Module UI
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly answers As New Queue(Of Action(Of Form))
     Private ReadOnly seen As New HashSet(Of Form)
+    Private ReadOnly closedDialogs As New List(Of Form)
     Private uiThread As Threading.Thread
     Private marshal As Control
     Private timer As Timer
@@ -41,9 +42,10 @@ Public Module UI
             Next
         Next
         Environment.CurrentDirectory = dir
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Concat(closedDialogs).ToList()
             If Not f Is marshal Then f.Dispose()
         Next
+        closedDialogs.Clear()
         modPublicVar.frmBB = Nothing
         modPublicVar.frmBBF = Nothing
         Messages.Clear()
@@ -113,6 +115,18 @@ Public Module UI
                 seen.Remove(f)
             ElseIf f.Modal AndAlso Not seen.Contains(f) Then
                 seen.Add(f)
+                ' A dialog shown again before the next tick is answered again.
+                Dim shown As Form = f
+                Dim hidden As EventHandler = Nothing
+                hidden = Sub(o, ev)
+                             If shown.Visible Then Exit Sub
+                             seen.Remove(shown)
+                             ' Mono's finalizer of an undisposed form can fail at exit.
+                             closedDialogs.Add(shown)
+                             GC.SuppressFinalize(shown)
+                             RemoveHandler shown.VisibleChanged, hidden
+                         End Sub
+                AddHandler f.VisibleChanged, hidden
                 Dim isBox As Boolean = f.GetType().Name = "MessageBoxForm"
                 If isBox Then Messages.Add(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f).ToString)
                 If answers.Count > 0 Then
