@@ -75,14 +75,14 @@ Public Class frmBook
         If (DgBB.Item(DgBB.CurrentRowIndex, 0) = 1) Then
             DgP.EndEdit(Me.DgP.TableStyles(0).GridColumnStyles("v"), e.Row, False)
         Else
-            DgP.EndEdit(Me.DgP.TableStyles(0).GridColumnStyles("vv"), e.Row, False)
+            DgP.EndEdit(Me.DgP.TableStyles(1).GridColumnStyles("vv"), e.Row, False)
         End If
         ' Отображаем изменения
         Call RefreshRow(e.Row)
         If (DgBB.Item(DgBB.CurrentRowIndex, 0) = 1) Then
             DgP.BeginEdit(Me.DgP.TableStyles(0).GridColumnStyles("v"), e.Row)
         Else
-            DgP.BeginEdit(Me.DgP.TableStyles(0).GridColumnStyles("vv"), e.Row)
+            DgP.BeginEdit(Me.DgP.TableStyles(1).GridColumnStyles("vv"), e.Row)
         End If
     End Sub
 

@@ -79,6 +79,37 @@ Public Class BookTests
     End Sub
 
     <Fact>
+    Public Sub QuantityOfAnIndicatorLineGoesToItsCorrectionLines()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
+                   Click(book.DgP, 0, 0)
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   main.DgLsm.CurrentCell = New DataGridCell(0, 5)
+                   main.DgLsm(0, 5) = 3
+                   main.BindingContext(main.DgLsm.DataSource).EndCurrentEdit()
+                   Dim lines As DataRow() = main.mdsSm.Tables("sm").Select("", "nom")
+                   Assert.Equal({3.0, 3.0}, lines.Select(Function(r) CDbl(r("k"))).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnalogueWithACheckedElementIsInsertedWithItsReplacement()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   Dim book As frmBook = Browse(main, 2, 0)
+                   Assert.True(book.DgP.Visible)
+                   Click(book.DgP, 0, 0)
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   Dim lines As DataRow() = main.mdsSm.Tables("sm").Select("", "nom")
+                   Assert.Equal({"1 3.0101001-01", "2 3.0101001/01", "0 +3.0101001/01"}, lines.Select(Function(r) String.Join(" ", r("m"), r("p"))).ToArray())
+                   Assert.Equal(-900.0, CDbl(lines(1)("e1")))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub InsertWithoutAnOpenEstimateIsRefused()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()

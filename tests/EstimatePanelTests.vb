@@ -221,4 +221,18 @@ Public Class EstimatePanelTests
                    Assert.Equal("300", totals(1))
                End Sub)
     End Sub
+    <Fact>
+    Public Sub EditedSectionRenumbersAndRecomputesItsLines()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Press(main.tBar, main.BtnEdit)
+                   main.RNomer.Text = "3"
+                   main.TKoef.Text = "1,5"
+                   main.BtnYes.PerformClick()
+                   Dim line As DataRow = main.mdsSm.Tables("sm").Rows(0)
+                   Assert.Equal({CObj(3S), 1.5, 300L, 100L, 400L}, {line("R"), line("kr"), line("s2"), line("s3"), line("s1")})
+               End Sub)
+    End Sub
 End Class

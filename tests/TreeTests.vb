@@ -223,4 +223,30 @@ Public Class TreeTests
                    Next
                End Sub)
     End Sub
+    ''' <summary>Holds or releases Shift in Mono's keyboard state, as a user's key press does.</summary>
+    Private Sub HoldShift(ByVal down As Boolean)
+        Dim x11 As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11")
+        Dim keyboard As Object = x11.GetField("Keyboard", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim table As Byte() = CType(keyboard.GetType().GetField("key_state_table", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(keyboard), Byte())
+        table(Keys.ShiftKey) = If(down, CByte(&H80), CByte(0))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteWithShiftIsForGood()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   main.TreeDB.SelectedNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   UI.Answer(DialogResult.Yes)
+                   HoldShift(True)
+                   Try
+                       UI.Press(main.tBar, main.BtnDel)
+                   Finally
+                       HoldShift(False)
+                   End Try
+                   Assert.Equal("Вы хотите удалить - Смета" & vbLf & "Продолжить?", UI.Messages.Last())
+                   Assert.Empty(main.TreeDB.Nodes(0).Nodes)
+                   Assert.Empty(main.TreeDB.Nodes(1).Nodes)
+                   Assert.False(File.Exists("Est/Мои сметы/1.0"))
+               End Sub)
+    End Sub
 End Class
