@@ -270,4 +270,18 @@ Public Class BookTests
                    Assert.True(book.Visible)
                End Sub)
     End Sub
+    <Fact>
+    Public Sub DoubleClickInTheListOpensTheChildAndTheBookStaysOne()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 0)
+                   book.ListBB.Items(1).Selected = True
+                   UI.Handle(book, "ListBB_DoubleClick")
+                   Assert.Equal("Бетонные работы", book.TreeBB.SelectedNode.Text)
+                   Assert.Equal({"Фундаменты"}, book.ListBB.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+                   UI.Press(main.tBar, main.BtnBook)
+                   Assert.Same(book, modPublicVar.frmBB)
+                   Assert.Equal(1, Application.OpenForms.OfType(Of frmBook)().Count())
+               End Sub)
+    End Sub
 End Class

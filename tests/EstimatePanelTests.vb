@@ -235,4 +235,28 @@ Public Class EstimatePanelTests
                    Assert.Equal({CObj(3S), 1.5, 300L, 100L, 400L}, {line("R"), line("kr"), line("s2"), line("s3"), line("s1")})
                End Sub)
     End Sub
+    <Fact>
+    Public Sub VatLineThatIsNotLastIsWarnedAboutOnClosing()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 For Each charge As String In {"НДС", "Непредвиденные"}
+                                     UI.Answer(Sub(a)
+                                                   Dim add As frmAddKf = CType(a, frmAddKf)
+                                                   Dim item As Integer = Enumerable.Range(0, add.ChLB.Items.Count).First(Function(i) add.ChLB.GetItemText(add.ChLB.Items(i)).StartsWith(charge))
+                                                   add.ChLB.SelectedIndex = item
+                                                   add.ChLB.SetItemChecked(item, True)
+                                                   add.BtnOkAdd.PerformClick()
+                                               End Sub)
+                                     itog.BtnDop.PerformClick()
+                                 Next
+                                 UI.Handle(itog, "BtnOk_Click")
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.StartsWith("Строка НДС должна быть последней!", UI.Messages.Last())
+               End Sub)
+    End Sub
 End Class

@@ -249,4 +249,25 @@ Public Class TreeTests
                    Assert.False(File.Exists("Est/Мои сметы/1.0"))
                End Sub)
     End Sub
+    <Fact>
+    Public Sub RenamingAFolderMovesItsDirectoryAndAnEmptyNameIsUndone()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim folder As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbP", "Новая папка")
+                   Estimates.Create(main, folder, "rbLs", "Смета")
+                   main.TreeDB.SelectedNode = folder
+                   main.TNaim.SelectAll()
+                   main.TNaim.SelectedText = "Школы"
+                   UI.Answer(DialogResult.Yes)
+                   main.BtnOk.PerformClick()
+                   Assert.Equal("Переименовать папку?", UI.Messages.Last())
+                   Assert.Equal("Школы", folder.Text)
+                   Assert.True(File.Exists("Est/Школы/1.0"))
+                   Assert.False(Directory.Exists("Est/Новая папка"))
+                   main.TNaim.SelectAll()
+                   main.TNaim.SelectedText = ""
+                   main.BtnOk.PerformClick()
+                   Assert.Equal("Школы", main.TNaim.Text)
+               End Sub)
+    End Sub
 End Class
