@@ -23,6 +23,23 @@ Public Class BookTests
         Next
     End Sub
 
+    ''' <summary>Searches the book through frmFind by a code, or else by two words with И.</summary>
+    Private Function Search(ByVal book As frmBook, ByVal code As String, Optional ByVal word1 As String = "", Optional ByVal word2 As String = "") As frmBBFin
+        UI.Answer(Sub(f)
+                      Dim find As frmFind = CType(f, frmFind)
+                      find.rbShifr.Checked = code <> ""
+                      find.rbNaim.Checked = code = ""
+                      find.tShifr.Text = code
+                      find.tNaim1.Text = word1
+                      find.tNaim2.Text = word2
+                      find.usl.SelectedIndex = 0
+                      find.BtnOk.PerformClick()
+                      f.Close()
+                  End Sub)
+        UI.Press(book.TBarBB, book.BtnFindBB)
+        Return modPublicVar.frmBBF
+    End Function
+
     <Fact>
     Public Sub BrowsingAPartGrowsTheTreeAndListsChildren()
         UI.Run(Sub()
@@ -160,16 +177,7 @@ Public Class BookTests
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    Dim book As frmBook = Browse(main)
-                   UI.Answer(Sub(f)
-                                 Dim find As frmFind = CType(f, frmFind)
-                                 find.rbNaim.Checked = True
-                                 find.tNaim1.Text = "ГРУНТ"
-                                 find.tNaim2.Text = "экскаватор"
-                                 find.usl.SelectedIndex = 0
-                                 find.BtnOk.PerformClick()
-                             End Sub)
-                   UI.Press(book.TBarBB, book.BtnFindBB)
-                   Dim found As frmBBFin = modPublicVar.frmBBF
+                   Dim found As frmBBFin = Search(book, "", "ГРУНТ", "экскаватор")
                    Assert.True(found.Visible)
                    Assert.Equal({"Земляные работы"}, found.TreeBBF.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
                End Sub)
@@ -180,14 +188,7 @@ Public Class BookTests
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    Dim book As frmBook = Browse(main)
-                   UI.Answer(Sub(f)
-                                 Dim find As frmFind = CType(f, frmFind)
-                                 find.rbShifr.Checked = True
-                                 find.tShifr.Text = "1.0"
-                                 find.BtnOk.PerformClick()
-                                 f.Close()
-                             End Sub)
-                   UI.Press(book.TBarBB, book.BtnFindBB)
+                   Search(book, "1.0")
                    Assert.Equal("Уточните шифр поиска!", UI.Messages.Last())
                End Sub)
     End Sub
@@ -212,14 +213,7 @@ Public Class BookTests
                    Dim main As frmMain = UI.NewMain()
                    Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
                    Dim book As frmBook = Browse(main)
-                   UI.Answer(Sub(f)
-                                 Dim find As frmFind = CType(f, frmFind)
-                                 find.rbShifr.Checked = True
-                                 find.tShifr.Text = "1.0101001"
-                                 find.BtnOk.PerformClick()
-                             End Sub)
-                   UI.Press(book.TBarBB, book.BtnFindBB)
-                   Dim found As frmBBFin = modPublicVar.frmBBF
+                   Dim found As frmBBFin = Search(book, "1.0101001")
                    Dim node As TreeNode = found.TreeBBF.Nodes(0)
                    Do
                        found.TreeBBF.SelectedNode = node
@@ -248,20 +242,13 @@ Public Class BookTests
                    Assert.StartsWith("Комплекс включает", text)
                End Sub)
     End Sub
+
     <Fact>
     Public Sub SearchWithoutMatchesSaysSoAndClosingReturnsToTheBook()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    Dim book As frmBook = Browse(main)
-                   UI.Answer(Sub(f)
-                                 Dim find As frmFind = CType(f, frmFind)
-                                 find.rbNaim.Checked = True
-                                 find.tNaim1.Text = "асфальт"
-                                 find.usl.SelectedIndex = 0
-                                 find.BtnOk.PerformClick()
-                             End Sub)
-                   UI.Press(book.TBarBB, book.BtnFindBB)
-                   Dim found As frmBBFin = modPublicVar.frmBBF
+                   Dim found As frmBBFin = Search(book, "", "асфальт")
                    Assert.EndsWith("(Поиск не дал результатов.)", found.Text)
                    ' Closing it shows the book and the search dialog again.
                    UI.Answer(Sub(f) f.Close())

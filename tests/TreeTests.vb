@@ -179,7 +179,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub PastedObjectTakesItsEstimates()
+    Public Sub PastedObjectTakesItsEstimatesAndItsEstimatePastesAlone()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    Dim obj As TreeNode = Estimates.ObjectWithTwoEstimates(main)
@@ -194,6 +194,14 @@ Public Class TreeTests
                    For Each est As TreeNode In copy.Nodes
                        Assert.True(File.Exists("Est/Мои сметы/" & Mid(est.Tag, 2) & "." & Mid(copy.Tag, 2)))
                    Next
+                   ' An estimate copied out of an object becomes an estimate of the folder.
+                   main.TreeDB.SelectedNode = obj.Nodes(0)
+                   main.MCopy.PerformClick()
+                   main.TreeDB.SelectedNode = main.TreeDB.Nodes(0)
+                   UI.Answer(DialogResult.Yes)
+                   main.MPaste.PerformClick()
+                   Dim copiedEstimate As TreeNode = main.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text.StartsWith("(копия) " & obj.Nodes(0).Text))
+                   Assert.True(File.Exists("Est/Мои сметы/" & Mid(copiedEstimate.Tag, 2) & ".0"))
                End Sub)
     End Sub
     <Fact>
