@@ -259,4 +259,20 @@ Public Class EstimatePanelTests
                    Assert.StartsWith("Строка НДС должна быть последней!", UI.Messages.Last())
                End Sub)
     End Sub
+    <Fact>
+    Public Sub SavingAnEstimateOfAnObjectUpdatesTheObjectsLine()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim obj As TreeNode = Estimates.ObjectWithTwoEstimates(main)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Dim est As TreeNode = obj.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Общестроительные работы")
+                   Estimates.Open(main, est)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Press(main.tBar, main.BtnSave)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/" & Mid(obj.Tag, 2) & ".O")
+                   Dim line As DataRow = ds.Tables("OsmStroki").Select("Naim='Общестроительные работы'").Single()
+                   Assert.Equal({"300", "0"}, {CStr(line("SumSMR")), CStr(line("SumOB"))})
+               End Sub)
+    End Sub
 End Class

@@ -76,6 +76,13 @@ Public Class TreeTests
                    Assert.Equal("Ремонт фасада", main.TreeDB.SelectedNode.Text)
                    main.BtnStart.PerformClick()
                    Assert.Equal("Достигнут конец списка.", UI.Messages.Last())
+                   ' With ИЛИ either word finds, and new words start again from the top.
+                   main.usl.SelectedIndex = 1
+                   main.tNaim1.Text = "кровли"
+                   main.BtnStart.PerformClick()
+                   Assert.Equal("Ремонт кровли", main.TreeDB.SelectedNode.Text)
+                   main.BtnStart.PerformClick()
+                   Assert.Equal("Ремонт фасада", main.TreeDB.SelectedNode.Text)
                End Sub)
     End Sub
 
