@@ -20,6 +20,14 @@ Public Class CustDataGrid
     End Property
 
     ''' <summary>
+    ''' Hands a Delete keystroke to the grid, as the key does while the grid has focus (SendKeys
+    ''' reaches no window on Mono without a window manager).
+    ''' </summary>
+    Public Sub SendDelete()
+        PreProcessMessage(Message.Create(Handle, WM_KEYDOWN, New IntPtr(Keys.Delete), IntPtr.Zero))
+    End Sub
+
+    ''' <summary>
     ''' Handles Delete, Shift+Delete and Ctrl+Delete only when a row is selected; other keys go to
     ''' the base grid.
     ''' </summary>

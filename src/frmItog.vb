@@ -156,7 +156,7 @@ Public Class frmItog
         If dgPr.CurrentRowIndex <> -1 Then
             dgPr.Select(dgPr.CurrentRowIndex)
             ' The grid handles Delete by removing the selected row, which raises Row_Deleted.
-            dgPr.PreProcessMessage(Message.Create(dgPr.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero))
+            dgPr.SendDelete()
         End If
     End Sub
     Private Sub MAdd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MAdd2.Click
@@ -166,7 +166,7 @@ Public Class frmItog
     Private Sub MDel2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MDel2.Click
         If dgDop.CurrentRowIndex <> -1 Then
             dgDop.Select(dgDop.CurrentRowIndex)
-            dgDop.PreProcessMessage(Message.Create(dgDop.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero))
+            dgDop.SendDelete()
         End If
     End Sub
     Private Sub LoadData()

@@ -215,9 +215,8 @@ Partial Public Class frmMain
         'Удаление строки локальной сметы
         If DgLsm.CurrentRowIndex <> -1 Then
             DgLsm.Select(DgLsm.CurrentRowIndex)
-            ' The Delete keystroke is handed to the grid itself (SendKeys reaches no window on
-            ' Mono without a window manager), so the grid's own Delete handling removes the row.
-            DgLsm.PreProcessMessage(Message.Create(DgLsm.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero))
+            ' The Delete keystroke is handed to the grid, whose own Delete handling removes the row.
+            DgLsm.SendDelete()
         End If
     End Sub
     Private Sub MSmIns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MSmIns.Click

@@ -210,7 +210,7 @@ Partial Public Class frmMain
                     ' Delete keystroke is sent so the grid handles the removal itself.
                     If DgLsm.CurrentRowIndex <> -1 Then
                         DgLsm.Select(DgLsm.CurrentRowIndex)
-                        DgLsm.PreProcessMessage(Message.Create(DgLsm.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero))
+                        DgLsm.SendDelete()
                     End If
                 Else
                     DelNode(TreeDB.SelectedNode)

@@ -1824,14 +1824,10 @@ Partial Public Class frmMain
             For Each rv As DataRowView In dv
                 r += 1
                 sh.Cells(r, 1).Value = "Раздел " & rv("R").ToString & ". " & rv("Rn").ToString : r += 1
-                For c = 0 To heads.Length - 1
-                    sh.Cells(r, c + 1).Value = heads(c)
-                Next
+                PutRow(sh, r, heads)
                 For Each lv As DataRowView In New DataView(ds.Tables("sm"), "R=" & rv("R").ToString, "nom", DataViewRowState.CurrentRows)
                     r += 1
-                    For c = 0 To cols.Length - 1
-                        sh.Cells(r, c + 1).Value = lv(cols(c))
-                    Next
+                    PutRow(sh, r, Array.ConvertAll(cols, Function(col) lv(col)))
                 Next
                 r += 1
                 sh.Cells(r, 3).Value = "Итого по разделу"
@@ -1848,16 +1844,12 @@ Partial Public Class frmMain
             sh.Cells(r, 1).Value = "Регион РФ: " & RegOsm.Text : r += 2
             cols = New String() {"nom", "Nomm", "Naim", "SumSMR", "SumOB", "SumPR", "SS", "FS"}
             heads = New String() {"№", "Номер", "Наименование", "Подряд", "Оборудование", "Прочие", "Начало", "Окончание"}
-            For c = 0 To heads.Length - 1
-                sh.Cells(r, c + 1).Value = heads(c)
-            Next
+            PutRow(sh, r, heads)
             dv = New DataView(ds.Tables("OsmStroki"))
             dv.Sort = "nom"
             For Each lv As DataRowView In dv
                 r += 1
-                For c = 0 To cols.Length - 1
-                    sh.Cells(r, c + 1).Value = lv(cols(c))
-                Next
+                PutRow(sh, r, Array.ConvertAll(cols, Function(col) lv(col)))
             Next
             r += 1
             sh.Cells(r, 3).Value = "Итого"
@@ -1875,6 +1867,13 @@ Partial Public Class frmMain
             sh.Cells(r, 5).Value = lv("s")
         Next
         xl.Visible = True
+    End Sub
+
+    ''' <summary>Writes the values into row r of the sheet, from its first column on.</summary>
+    Private Shared Sub PutRow(ByVal sh As excel.Worksheet, ByVal r As Integer, ByVal values As Object())
+        For c As Integer = 0 To values.Length - 1
+            sh.Cells(r, c + 1).Value = values(c)
+        Next
     End Sub
 
 End Class

@@ -111,11 +111,9 @@ Public Module UI
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Visible Then
-                seen.Remove(f)
-            ElseIf f.Modal AndAlso Not seen.Contains(f) Then
+            If f.Visible AndAlso f.Modal AndAlso Not seen.Contains(f) Then
                 seen.Add(f)
-                ' A dialog shown again before the next tick is answered again.
+                ' Once hidden, the dialog is answered again when it is shown again.
                 Dim shown As Form = f
                 Dim hidden As EventHandler = Nothing
                 hidden = Sub(o, ev)
