@@ -205,6 +205,7 @@ Public Class frmBBFin
             modaP.SelectCommand.Parameters(2).Value = DgBBF(DgBBF.CurrentRowIndex, 3)
             modaP.SelectCommand.Parameters(3).Value = DgBBF(DgBBF.CurrentRowIndex, 4)
             Try
+                DgPF.DataSource = Nothing
                 mdtP.Clear()
                 modaP.Fill(mdtP)
                 RC.MSmNewR_Click(mdtP, "")
@@ -359,6 +360,9 @@ Public Class frmBBFin
             If Mid(selNode.Parent.Tag, 1, 1) <> "P" Then
                 Dim b1, b3, b4, b5 As Short
                 Try
+                    ' Mono's grid fails when its emptied list gets a first row: it is bound again
+                    ' after the fill.
+                    DgBBF.DataSource = Nothing
                     mdtBB.Clear()
                     b3 = CByte(Mid(selNode.Parent.Parent.Parent.Parent.Tag, 2))
                     b4 = CByte(Mid(selNode.Parent.Parent.Parent.Tag, 2))
@@ -370,6 +374,7 @@ Public Class frmBBFin
                     modaBB.SelectCommand.Parameters(2).Value = b4
                     modaBB.SelectCommand.Parameters(3).Value = b5
                     modaBB.Fill(mdtBB)
+                    DgBBF.DataSource = mdtBB
                     RC.MSmNewR_Click(mdtBB, "")
 
                 Catch
@@ -377,6 +382,7 @@ Public Class frmBBFin
 
                 If b1 = 1 Then
                     Try
+                        DgPF.DataSource = Nothing
                         mdtP.Clear()
                         If mdtBB.Rows.Count > 0 Then
                             modaP.SelectCommand.Parameters(0).Value = DgBBF(DgBBF.CurrentRowIndex, 1)
@@ -391,6 +397,7 @@ Public Class frmBBFin
                         End If
 
                         modaP.Fill(mdtP)
+                        DgPF.DataSource = mdv
                         RC.MSmNewR_Click(mdtP, "")
                     Catch
                     End Try

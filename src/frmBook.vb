@@ -152,6 +152,7 @@ Public Class frmBook
                 modaP.SelectCommand.Parameters(2).Value = DgBB(DgBB.CurrentRowIndex, 3)
                 modaP.SelectCommand.Parameters(3).Value = DgBB(DgBB.CurrentRowIndex, 4)
                 Try
+                    DgP.DataSource = Nothing
                     mdsP.Tables(0).Clear()
                     modaP.Fill(mdsP, "poprav")
                     RC.MSmNewR_Click(mdsP.Tables("poprav"), "")
@@ -175,6 +176,7 @@ Public Class frmBook
                 ' the group was opened in TreeIzm.
                 modaPA.SelectCommand.CommandText = strSQL
                 Try
+                    DgP.DataSource = Nothing
                     mdsP.Tables(1).Clear()
                     ' Elements are loaded only when the row's nomer (column 2) is 1. Otherwise
                     ' poprav_analog stays cleared.
@@ -190,10 +192,10 @@ Public Class frmBook
             End If
         End If
         ' Each reload puts DgP on row 0, column 1, and shows it only if it has rows.
-        DgP.CurrentRowIndex = 0
-        DgP.CurrentCell = New DataGridCell(0, 1)
         bm = Me.BindingContext(DgP.DataSource)
         If bm.Count > 0 Then
+            DgP.CurrentRowIndex = 0
+            DgP.CurrentCell = New DataGridCell(0, 1)
             Me.DgP.Visible = True
         Else
             Me.DgP.Visible = False
@@ -349,6 +351,9 @@ Public Class frmBook
             ' nomer, n_tab, whatever the variable names say.
             If Mid(selNode.Parent.Tag, 1, 1) <> "P" Then
                 Try
+                    ' Mono's grid fails when its emptied list gets a first row: it is bound again
+                    ' after the fill.
+                    DgBB.DataSource = Nothing
                     mdtBB.Clear()
                     sPart = CByte(Mid(selNode.Parent.Parent.Parent.Parent.Tag, 2))
                     sNomer = CByte(Mid(selNode.Parent.Parent.Parent.Tag, 2))
@@ -359,6 +364,7 @@ Public Class frmBook
                     modaBB.SelectCommand.Parameters(2).Value = sNomer
                     modaBB.SelectCommand.Parameters(3).Value = sShifr
                     modaBB.Fill(mdtBB)
+                    DgBB.DataSource = mdtBB
                     RC.MSmNewR_Click(mdtBB, "")
                     ' The caption doubles as a layout flag. The analogue layout has 9 columns
                     ' ending in rab at index 8. This removes that rab and re-adds itogo, rab and
@@ -389,6 +395,7 @@ Public Class frmBook
                 End Try
                 If sTypeShifr = 1 Then
                     Try
+                        DgP.DataSource = Nothing
                         mdsP.Tables(0).Clear()
                         ' An empty group still runs the corrections query, with all keys 0,
                         ' instead of reading row 0 of an empty grid.
@@ -431,6 +438,7 @@ Public Class frmBook
                 Me.DgBB.TableStyles("obosn").GridColumnStyles("namer").Width = Me.DgBB.Width - 410
             Else
                 Try
+                    DgBB.DataSource = Nothing
                     mdtBB.Clear()
                     sTypeShifr = 3
                     sPart = 1
@@ -446,6 +454,7 @@ Public Class frmBook
                     modaBB.SelectCommand.Parameters(2).Value = sNomer
                     modaBB.SelectCommand.Parameters(3).Value = sShifr
                     modaBB.Fill(mdtBB)
+                    DgBB.DataSource = mdtBB
                     RC.MSmNewR_Click(mdtBB, "")
                     If Me.DgBB.CaptionText <> "Выбор типа аналога" Then
                         ' Removal runs from the highest index down so that each removal leaves the
@@ -465,6 +474,7 @@ Public Class frmBook
                     MessageBox.Show(ex.ToString)
                 End Try
                 Try
+                    DgP.DataSource = Nothing
                     mdsP.Tables(1).Clear()
                     ' Replaceable elements are loaded here only for nomer 1, and always with the
                     ' objem quantity. Other analogue types leave poprav_analog empty, so DgP is

@@ -322,8 +322,11 @@ Partial Public Class frmMain
             ' The number is read before Delete, because a deleted row's values can no longer be
             ' read.
             Dim ns As Short = CType(dr.Item("Nomer"), Short)
+            ' Mono's grid keeps a current row past the shortened list: it is bound again after.
+            DgSmeta.DataSource = Nothing
             dr.Delete()
             dv.AllowDelete = False
+            DgSmeta.DataSource = dv
             Dim k As Integer
             ' The summary range becomes the earliest SS and the latest FS of the remaining
             ' estimates.

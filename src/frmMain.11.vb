@@ -28,7 +28,9 @@ Partial Public Class frmMain
         Dim mdvOsmStrok1 As DataView
         mdvOsmStrok = CType(DgSmeta.DataSource, DataView)
         ' Row filters on the grid's view are changed below. The "nom" sort is restored once
-        ' renumbering ends.
+        ' renumbering ends, and the grid is bound again then: Mono's grid fails when its emptied
+        ' list gets a first row.
+        DgSmeta.DataSource = Nothing
         mdvOsmStrok.Sort = ""
         mdvOsm.RowFilter = "Tip=2 and Ext=" + Mid(CStr(selnode.Tag), 2)
         ' Renumbering repeats until a full pass finds nothing to move. Each moved row leaves the
@@ -137,6 +139,7 @@ Partial Public Class frmMain
         End While
         mdvOsmStrok.RowFilter = ""
         mdvOsmStrok.Sort = "nom"
+        DgSmeta.DataSource = mdvOsmStrok
         mdvOsm.RowFilter = "Tip=2 and Ext=" + Mid(CStr(selnode.Tag), 2)
         ' 99 means no estimate seen yet. If all estimates share one R, v takes it; any mismatch
         ' gives 0. For example, R of 3,3 gives 3, R of 3,5 gives 0, and no estimates gives 0.

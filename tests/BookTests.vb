@@ -13,16 +13,6 @@ Public Class BookTests
         Return book
     End Function
 
-    ''' <summary>A mouse click in the middle of a grid's cell.</summary>
-    Private Sub Click(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
-        Application.DoEvents()
-        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
-        For Each name As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(DataGrid).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {e})
-        Next
-    End Sub
-
     ''' <summary>Searches the book through frmFind by a code, or else by two words with И.</summary>
     Private Function Search(ByVal book As frmBook, ByVal code As String, Optional ByVal word1 As String = "", Optional ByVal word2 As String = "") As frmBBFin
         UI.Answer(Sub(f)
@@ -63,8 +53,8 @@ Public Class BookTests
                    Assert.Equal(3, CType(book.DgBB.DataSource, DataTable).Rows.Count)
                    Assert.True(book.DgP.Visible)
                    ' The user picks the first indicator, then clicks the first correction's check box.
-                   Click(book.DgBB, 0, 6)
-                   Click(book.DgP, 0, 0)
+                   UI.Click(book.DgBB, 0, 6)
+                   UI.Click(book.DgP, 0, 0)
                    Assert.Equal(True, book.DgP(0, 0))
                    UI.Press(book.TBarBB, book.BtnInsBB)
                    Assert.Equal("Выбранная позиция вставлена!", UI.Messages.Last())
@@ -76,13 +66,29 @@ Public Class BookTests
     End Sub
 
     <Fact>
+    Public Sub ClickedIndicatorShowsItsCorrectionsAndBothCheckedOnesAreInserted()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
+                   UI.Click(book.DgBB, 1, 6)
+                   Assert.Equal("1.0101001-02/1", book.DgP(0, 1))
+                   UI.Click(book.DgP, 0, 0)
+                   UI.Click(book.DgP, 1, 0)
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   Dim lines As DataRow() = main.mdsSm.Tables("sm").Select("", "nom")
+                   Assert.Equal({"1.0101001-02", "1.0101001-02/1", "1.0101001-02/2"}, lines.Select(Function(r) CStr(r("p"))).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DeletingAnIndicatorLineTakesItsCorrectionLines()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
                    Estimates.Open(main, est)
                    Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
-                   Click(book.DgP, 0, 0)
+                   UI.Click(book.DgP, 0, 0)
                    UI.Press(book.TBarBB, book.BtnInsBB)
                    book.BindingContext(book.DgBB.DataSource).Position = 1
                    UI.Press(book.TBarBB, book.BtnInsBB)
@@ -101,7 +107,7 @@ Public Class BookTests
                    Dim main As frmMain = UI.NewMain()
                    Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
                    Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
-                   Click(book.DgP, 0, 0)
+                   UI.Click(book.DgP, 0, 0)
                    UI.Press(book.TBarBB, book.BtnInsBB)
                    main.DgLsm.CurrentCell = New DataGridCell(0, 5)
                    main.DgLsm(0, 5) = 3
@@ -118,7 +124,7 @@ Public Class BookTests
                    Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
                    Dim book As frmBook = Browse(main, 2, 0)
                    Assert.True(book.DgP.Visible)
-                   Click(book.DgP, 0, 0)
+                   UI.Click(book.DgP, 0, 0)
                    UI.Press(book.TBarBB, book.BtnInsBB)
                    Dim lines As DataRow() = main.mdsSm.Tables("sm").Select("", "nom")
                    Assert.Equal({"1 3.0101001-01", "2 3.0101001/01", "0 +3.0101001/01"}, lines.Select(Function(r) String.Join(" ", r("m"), r("p"))).ToArray())
@@ -240,6 +246,28 @@ Public Class BookTests
                              End Sub)
                    UI.Press(found.TBarBBF, found.BtnDop)
                    Assert.StartsWith("Комплекс включает", text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchWindowsGridsFollowClicks()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   Dim found As frmBBFin = Search(Browse(main), "1.0101001")
+                   Dim node As TreeNode = found.TreeBBF.Nodes(0)
+                   Do
+                       found.TreeBBF.SelectedNode = node
+                       node.Expand()
+                       Application.DoEvents()
+                       If node.Nodes.Count = 0 Then Exit Do
+                       node = node.Nodes(0)
+                   Loop
+                   UI.Click(found.DgBBF, 1, 6)
+                   Assert.Equal("1.0101001-02/1", found.DgPF(0, 1))
+                   UI.Click(found.DgPF, 1, 0)
+                   UI.Press(found.TBarBBF, found.BtnInsBBF)
+                   Assert.Equal({"1.0101001-02", "1.0101001-02/2"}, main.mdsSm.Tables("sm").Select("", "nom").Select(Function(r) CStr(r("p"))).ToArray())
                End Sub)
     End Sub
 

@@ -21,6 +21,18 @@ Public Class ObjectPanelTests
     End Sub
 
     <Fact>
+    Public Sub ClickedEstimateIsTheOneFreed()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.ObjectWithTwoEstimates(main)
+                   UI.Click(main.DgSmeta, 1, 2)
+                   UI.Answer(DialogResult.Yes)
+                   UI.Press(main.tBar, main.BtnFree)
+                   Assert.Equal({"Общестроительные работы"}, main.mdsSm.Tables("OsmStroki").Select().Select(Function(r) CStr(r("Naim"))).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SummaryEstimateAddsTheChargesToTheTotals()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()

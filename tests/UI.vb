@@ -77,6 +77,17 @@ Public Module UI
         m.Invoke(target, New Object() {target, If(e, EventArgs.Empty)})
     End Sub
 
+    ''' <summary>A mouse click in the middle of a grid's cell.</summary>
+    Public Sub Click(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
+        Application.DoEvents()
+        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        Cursor.Position = grid.PointToScreen(e.Location)
+        For Each name As String In {"OnMouseDown", "OnMouseUp", "OnClick", "OnMouseClick"}
+            GetType(DataGrid).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {e})
+        Next
+    End Sub
+
     Public Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().LastOrDefault()
     End Function
