@@ -192,6 +192,8 @@ Public Class frmBBFin
 
     Private Sub Position_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim x As CurrencyManager
+        ' While TreeIzm refills the unbound grid, it reloads DgPF itself.
+        If DgBBF.DataSource Is Nothing Then Exit Sub
         If DgPF.Visible AndAlso DgPF.CurrentRowIndex <> -1 Then
             DgPF.EndEdit(CurrentColumn(DgPF), DgPF.CurrentRowIndex, False)
             DgPF.CurrentRowIndex = DgPF.CurrentRowIndex
@@ -878,6 +880,8 @@ Public Class frmBBFin
                 Exit For
             End If
         Next
+        ' Mono expands a collapsed parent when its child is selected: it is expanded first.
+        selNode.EnsureVisible()
         TreeIzm(selNode)
         TreeBBF.SelectedNode = selNode
         TreeBBF.SelectedNode.Expand()

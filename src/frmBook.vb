@@ -137,6 +137,8 @@ Public Class frmBook
     ''' </summary>
     Private Sub Position_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim bm As BindingManagerBase
+        ' While TreeIzm refills the unbound grid, it reloads DgP itself.
+        If DgBB.DataSource Is Nothing Then Exit Sub
         If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then
             DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
             DgP.CurrentRowIndex = DgP.CurrentRowIndex
@@ -364,7 +366,6 @@ Public Class frmBook
                     modaBB.SelectCommand.Parameters(2).Value = sNomer
                     modaBB.SelectCommand.Parameters(3).Value = sShifr
                     modaBB.Fill(mdtBB)
-                    DgBB.DataSource = mdtBB
                     RC.MSmNewR_Click(mdtBB, "")
                     ' The caption doubles as a layout flag. The analogue layout has 9 columns
                     ' ending in rab at index 8. This removes that rab and re-adds itogo, rab and
@@ -391,6 +392,9 @@ Public Class frmBook
                         Me.DgBB.TableStyles(0).GridColumnStyles.Add(newColumn3)
                         Me.DgBB.CaptionText = "Выбор показателя"
                     End If
+                    ' Binding again also binds the columns added above, which Mono's grid
+                    ' leaves out otherwise.
+                    DgBB.DataSource = mdtBB
                 Catch
                 End Try
                 If sTypeShifr = 1 Then
@@ -454,7 +458,6 @@ Public Class frmBook
                     modaBB.SelectCommand.Parameters(2).Value = sNomer
                     modaBB.SelectCommand.Parameters(3).Value = sShifr
                     modaBB.Fill(mdtBB)
-                    DgBB.DataSource = mdtBB
                     RC.MSmNewR_Click(mdtBB, "")
                     If Me.DgBB.CaptionText <> "Выбор типа аналога" Then
                         ' Removal runs from the highest index down so that each removal leaves the
@@ -470,6 +473,7 @@ Public Class frmBook
                         Me.DgBB.TableStyles(0).GridColumnStyles.Add(newColumn2)
                         Me.DgBB.CaptionText = "Выбор типа аналога"
                     End If
+                    DgBB.DataSource = mdtBB
                 Catch ex As Exception
                     MessageBox.Show(ex.ToString)
                 End Try
@@ -1140,6 +1144,9 @@ Public Class frmBook
                 Exit For
             End If
         Next
+        ' Mono expands a collapsed parent when its child is selected, and the expand handlers
+        ' select the parent: it is expanded first.
+        nd.EnsureVisible()
         TreeIzm(nd)
         Me.TreeBB.SelectedNode = nd
         Me.TreeBB.SelectedNode.Expand()

@@ -285,6 +285,61 @@ Public Class BookTests
                    Assert.True(book.Visible)
                End Sub)
     End Sub
+    ''' <summary>A double click on a list's item: the item is selected, then the list's DoubleClick.</summary>
+    Private Sub DoubleClick(ByVal list As ListView, ByVal item As Integer)
+        list.Items(item).Selected = True
+        GetType(ListView).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, New Object() {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Whether the grid draws the column: a cell of it has a width and a click there hits it.</summary>
+    Private Function Shown(ByVal grid As DataGrid, ByVal column As Integer) As Boolean
+        Dim cell As Drawing.Rectangle = grid.GetCellBounds(0, column)
+        Return cell.Width > 0 AndAlso grid.HitTest(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2).Column = column
+    End Function
+
+    <Fact>
+    Public Sub TotalColumnsShowAfterAnyOrderOfVisits()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 2, 0)
+                   Assert.True(Shown(book.DgBB, 8))
+                   Assert.Equal(9000.0, CDbl(book.DgBB(0, 8)))
+                   ' Then down part 2 by double clicks on the list, as a user goes.
+                   book.TreeBB.SelectedNode = book.TreeBB.Nodes(1)
+                   For i As Integer = 1 To 5
+                       DoubleClick(book.ListBB, 0)
+                   Next
+                   Assert.Equal({4300.0, 1500.0, 2800.0}, {8, 9, 10}.Select(Function(c) CDbl(book.DgBB(0, c))).ToArray())
+                   Assert.All({8, 9, 10}, Sub(c) Assert.True(Shown(book.DgBB, c)))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickUnderACollapsedNodeOpensTheChild()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main)
+                   book.TreeBB.Nodes(0).Collapse()
+                   book.TreeBB.SelectedNode = book.TreeBB.Nodes(0)
+                   DoubleClick(book.ListBB, 1)
+                   Assert.Equal("Бетонные работы", book.TreeBB.SelectedNode.Text)
+                   Assert.Equal({"Фундаменты"}, book.ListBB.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickInTheSearchListUnderACollapsedNodeOpensTheChild()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim found As frmBBFin = Search(Browse(main), "", "ГРУНТ", "экскаватор")
+                   found.TreeBBF.Nodes(0).Collapse()
+                   found.TreeBBF.SelectedNode = found.TreeBBF.Nodes(0)
+                   DoubleClick(found.ListBBF, 0)
+                   Assert.Equal("Земляные работы", found.TreeBBF.SelectedNode.Text)
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub DoubleClickInTheListOpensTheChildAndTheBookStaysOne()
         UI.Run(Sub()
