@@ -90,6 +90,20 @@ Public Class FormattableTextBoxColumn : Inherits DataGridTextBoxColumn
         If Me.MappingName = "e1" Or Me.MappingName = "s1" Or Me.MappingName = "s2" Or Me.MappingName = "s3" Then Exit Sub
         MyBase.Edit(source, rowNum, bounds, [readOnly], instantText, cellIsVisible)
     End Sub
+
+    ''' <summary>
+    ''' Mono's grid commits a cell before its editor's Validating runs: the shown controls are
+    ''' validated first, so that a check on the editor corrects or refuses the typed text. A
+    ''' refused text is not committed, and the editor takes the cell's value back.
+    ''' </summary>
+    Protected Overrides Function Commit(ByVal dataSource As CurrencyManager, ByVal rowNum As Integer) As Boolean
+        If Me.TextBox.Visible AndAlso Not Me.TextBox.FindForm().ValidateChildren() Then
+            Me.TextBox.Text = Me.GetColumnValueAtRow(dataSource, rowNum).ToString
+            Abort(rowNum)
+            Return False
+        End If
+        Return MyBase.Commit(dataSource, rowNum)
+    End Function
 #End Region
 
 End Class

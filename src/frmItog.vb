@@ -28,7 +28,7 @@ Public Class frmItog
         ' column order.
         col.Width = 0
         tbs.GridColumnStyles.Add(col)
-        col = New DataGridTextBoxColumn
+        col = New FormattableTextBoxColumn
         col.MappingName = "kn"
         col.HeaderText = "№"
         col.Width = 40
@@ -291,15 +291,17 @@ Public Class frmItog
         End If
     End Sub
 
+    ''' <summary>Closing validates only what is shown: Mono validates the hidden cell editors too.</summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return ValidateChildren(ValidationConstraints.Visible)
+    End Function
+
     ''' <summary>
     ''' A point is turned into a comma before the numeric check. Cancel keeps focus in the cell
     ''' until the value parses.
     ''' </summary>
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim tb As TextBox = CType(sender, TextBox)
-        ' Closing the window on Mono validates the grids' hidden cell editors too, which hold no
-        ' value being typed.
-        If Not tb.Visible Then Exit Sub
         tb.Text = tb.Text.Replace(".", ",")
         If Not IsNumeric(tb.Text) Then
             MessageBox.Show("Значение неверно." & vbCrLf & "Допускается использование символов '0123456789,'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)

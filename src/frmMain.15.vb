@@ -255,6 +255,14 @@ Partial Public Class frmMain
         PanLsm.Visible = False
 
     End Sub
+    ''' <summary>
+    ''' Closing validates only what is shown: Mono validates hidden boxes and the grid's hidden
+    ''' cell editor too, whose checks would stop the close.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return ValidateChildren(ValidationConstraints.Visible)
+    End Function
+
     Private Sub TKoef_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TKoef.Validating
         Dim csep As String = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
         ' Only "." and "," cultures are normalized. Both marks map to the decimal separator, so
@@ -277,8 +285,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim t As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        ' Closing the window on Mono validates the grid's hidden cell editor too.
-        If Not t.Visible Then Exit Sub
         ' Column 5 is "k" (quantity) in the "sm" style built in makeDGStyle. Adding or reordering
         ' columns there shifts this index.
         If DgLsm.CurrentCell.ColumnNumber <> 5 Then Exit Sub

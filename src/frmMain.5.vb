@@ -177,12 +177,8 @@ Partial Public Class frmMain
             ' with no child nodes.
             If Mid(CurrentNode.Tag, 1, 1) = "L" Or _
                             Mid(CurrentNode.Tag, 1, 1) = "O" And CurrentNode.FirstNode Is Nothing Then
-                BtnNew.Visible = False
-                tBar.Focus()
-                ' SendKeys.Send queues the keystroke and returns without waiting for it to be
-                ' handled, so the key may be processed after BtnNew is shown again.
-                SendKeys.Send("{ENTER}")
-                BtnNew.Visible = True
+                ' The toolbar's open button opens it.
+                tBar_ButtonClick(tBar, New ToolBarButtonClickEventArgs(BtnOpen))
             End If
         End With
     End Sub

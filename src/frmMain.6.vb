@@ -92,6 +92,8 @@ Partial Public Class frmMain
             mReg.Checked = False
         End If
         TNaim.Enabled = True
+        ' The name shown here is no edit: Mono keeps the undo buffer when Text is set from code.
+        TNaim.ClearUndo()
         LNomer.Visible = True
         TNomer.Visible = True
         BtnOk.Visible = True

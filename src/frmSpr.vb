@@ -287,11 +287,13 @@ Public Class frmSpr
         End If
     End Sub
 
+    ''' <summary>Closing validates only what is shown: Mono validates the hidden cell editors too.</summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return ValidateChildren(ValidationConstraints.Visible)
+    End Function
+
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim tb As TextBox = CType(sender, TextBox)
-        ' Closing the window on Mono validates the grid's hidden cell editors too, which hold no
-        ' value being typed.
-        If Not tb.Visible Then Exit Sub
 
         ' A point is turned into a comma so that either separator passes IsNumeric under a
         ' comma-decimal culture. Empty text fails the check and keeps focus in the cell.

@@ -46,18 +46,23 @@ Public Class EstimatePanelTests
     End Sub
 
     <Fact>
-    Public Sub QuantityThatIsNotANumberIsRefused()
+    Public Sub QuantityThatIsNotANumberIsRefusedWhenLeft()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    OpenNew(main)
                    TypeLine(main, 0, "Кладка стен", 2, 100, 50)
-                   main.DgLsm.CurrentCell = New DataGridCell(0, 5)
+                   UI.Click(main.DgLsm, 0, 5)
                    Dim box As TextBox = CType(main.DgLsm.TableStyles("sm").GridColumnStyles("k"), DataGridTextBoxColumn).TextBox
-                   box.Text = "два"
-                   Dim e As New ComponentModel.CancelEventArgs
-                   GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, New Object() {e})
-                   Assert.True(e.Cancel)
+                   UI.Type(box, "12abc")
+                   UI.Key(box, Keys.Tab)
                    Assert.StartsWith("Значение количества неверно.", UI.Messages.Last())
+                   Assert.Equal(2.0, CDbl(main.mdsSm.Tables("sm").Rows(0)("k")))
+                   ' A point stands for the decimal comma.
+                   UI.Click(main.DgLsm, 0, 5)
+                   UI.Type(box, "12.5")
+                   UI.Key(box, Keys.Tab)
+                   Assert.Equal(12.5, CDbl(main.mdsSm.Tables("sm").Rows(0)("k")))
+                   Assert.Equal(1, UI.Messages.Count)
                End Sub)
     End Sub
 

@@ -53,4 +53,28 @@ Public Class ServiceTests
                    Assert.Equal({"НДС удалять нельзя!", "Коэффициенты на 2008 г. удалять нельзя!"}, UI.Messages.ToArray())
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub WrongPercentIsRefusedAndAPointStandsForTheComma()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   UI.Answer(Sub(f)
+                                 Dim spr As frmSpr = CType(f, frmSpr)
+                                 UI.Click(spr.dg, 0, 2)
+                                 Dim box As TextBox = CType(spr.dg.TableStyles("SprVrem").GridColumnStyles("VremPr"), DataGridTextBoxColumn).TextBox
+                                 UI.Type(box, "abc")
+                                 UI.Key(box, Keys.Tab)
+                                 UI.Click(spr.dg, 0, 2)
+                                 UI.Type(box, "2.5")
+                                 spr.BtnOk.Focus()
+                                 spr.BtnOk.PerformClick()
+                             End Sub)
+                   main.MenuVrem.PerformClick()
+                   Assert.Equal({"Значение неверно." & vbCrLf & "Допускается использование символов '0123456789,'"}, UI.Messages.ToArray())
+                   Dim ds As New DataSet
+                   ds.ReadXmlSchema("Est/dsSpr.xsd")
+                   ds.ReadXml("Est/SprVrem.x")
+                   Assert.Equal(2.5, CDbl(ds.Tables("SprVrem").Rows(0)("VremPr")))
+               End Sub)
+    End Sub
 End Class

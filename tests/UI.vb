@@ -88,6 +88,31 @@ Public Module UI
         Next
     End Sub
 
+    ''' <summary>A key pressed in the control, as the message loop hands it on: WM_KEYDOWN, then WM_KEYUP.</summary>
+    Public Sub Key(ByVal target As Control, ByVal k As Keys)
+        Send(target, &H100, k)
+        Send(target, &H101, k)
+    End Sub
+
+    ''' <summary>Text typed into the control: a WM_CHAR for each character.</summary>
+    Public Sub Type(ByVal target As Control, ByVal text As String)
+        For Each c As Char In text
+            Send(target, &H102, AscW(c))
+        Next
+    End Sub
+
+    ' What Mono's message loop does with a key message: the control's preprocessing, then its
+    ' window procedure unless the preprocessing took the message.
+    Private Sub Send(ByVal target As Control, ByVal msg As Integer, ByVal wParam As Integer)
+        Dim args As Object() = {Message.Create(target.Handle, msg, New IntPtr(wParam), IntPtr.Zero)}
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim state As Object = GetType(Control).GetMethod("PreProcessControlMessageInternal", flags).Invoke(target, args)
+        If CType(state, PreProcessControlState) <> PreProcessControlState.MessageProcessed Then
+            GetType(Control).GetMethod("WndProc", flags).Invoke(target, args)
+        End If
+        Application.DoEvents()
+    End Sub
+
     Public Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().LastOrDefault()
     End Function
