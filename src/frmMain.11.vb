@@ -385,6 +385,7 @@ Partial Public Class frmMain
             ' The "rr" table must hold at least one section, or setting index 0 throws.
             Me.Razdel.SelectedIndex = 0
             Razdel_SelectedValueChanged(Razdel, EventArgs.Empty)
+            Me.RNaim.Items.Clear()
             For Each rw In mdsSpr.Tables(0).Rows
                 Me.RNaim.Items.Add(rw("NaimR"))
             Next

@@ -441,6 +441,14 @@ Partial Public Class frmMain
         End Select
     End Sub
 
+    Private Sub Bindings_Clearing(ByVal sender As Object, ByVal e As System.ComponentModel.CollectionChangeEventArgs)
+        If e.Action <> System.ComponentModel.CollectionChangeAction.Refresh Then Exit Sub
+        For Each b As Binding In CType(sender, ControlBindingsCollection)
+            b.DataSourceUpdateMode = DataSourceUpdateMode.Never
+            b.ControlUpdateMode = ControlUpdateMode.Never
+        Next
+    End Sub
+
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Df As DirectoryInfo
         Dim TDelete As Boolean = False
@@ -448,6 +456,11 @@ Partial Public Class frmMain
         Dim Ds2 As New DataSet
 
         frmM = Me
+        ' Mono keeps a cleared binding writing into its old row and reading from it: each one is
+        ' stopped as the code clears it.
+        For Each c As Control In New Control() {TNaimSm, TNomerSm, DTSm1, DTSm2, TNaimLsm, TNomerLsm, DT1Lsm, DT2Lsm, Vid, DT1R, DT2R, St1, St2, St3, TNamer}
+            AddHandler c.DataBindings.CollectionChanging, AddressOf Bindings_Clearing
+        Next
         Try
             ' RFreg is assigned to Reg after readRF, converted with CShort like the regions' kod
             ' and the estimates' R.

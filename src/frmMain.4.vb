@@ -1770,6 +1770,7 @@ Partial Public Class frmMain
         'frmMain
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        ' Mono's scaling to its larger font moved the right-anchored details past the tab.
         Me.AutoScale = False
         Me.ClientSize = New System.Drawing.Size(782, 563)
         Me.Controls.Add(Me.PanLsm)

@@ -22,7 +22,11 @@ Public Class EstimatePanelTests
     Public Sub OpenShowsTheEstimateAndHidesTheTree()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
-                   OpenNew(main)
+                   Dim est As TreeNode = OpenNew(main)
+                   ' Opened again, it lists each section name once.
+                   UI.Press(main.tBar, main.BtnClose)
+                   Estimates.Open(main, est)
+                   Assert.Equal(5, main.RNaim.Items.Count)
                    Assert.True(main.PanLsm.Visible)
                    Assert.False(main.TreeDB.Visible)
                    Assert.Equal("Смета", main.TNaimLsm.Text)
@@ -67,6 +71,23 @@ Public Class EstimatePanelTests
     End Sub
 
     <Fact>
+    Public Sub SecondEstimateOpenedShowsAndSavesItsOwnNameAndKind()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim first As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Общестроительные работы", 0)
+                   Dim second As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Оборудование школы", 1)
+                   Estimates.Open(main, first)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Estimates.Open(main, second)
+                   Assert.Equal({"Оборудование школы", "Оборудование"}, {main.TNaimLsm.Text, main.Vid.Text})
+                   UI.Press(main.tBar, main.BtnSave)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/" & Mid(CStr(second.Tag), 2) & ".0")
+                   Assert.Equal({CObj("Оборудование школы"), "1"}, {ds.Tables("Lsm").Rows(0)("Naim"), ds.Tables("Lsm").Rows(0)("Vid")})
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub NewSectionTakesTheNextNumberAndItsIndex()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
@@ -80,8 +101,14 @@ Public Class EstimatePanelTests
                    Dim added As DataRow = main.mdsSm.Tables("rr").Rows.Cast(Of DataRow).Single(Function(r) CInt(r("R")) = 2)
                    Assert.Equal("Фундаменты", added("Rn"))
                    Assert.Equal(1.01, CDbl(added("i")), 3)
+                   ' The estimate's period is written as the sections' months are, and the first
+                   ' section keeps its own.
+                   Assert.Equal({"январь 2008", "март 2008"}, {main.DT1Lsm.Text, main.DT2Lsm.Text})
+                   Dim first As DataRow = main.mdsSm.Tables("rr").Rows.Cast(Of DataRow).Single(Function(r) CInt(r("R")) = 1)
+                   Assert.Equal({CObj("январь 2008"), "январь 2008"}, {first("SS"), first("FS")})
                    ' A section number that is taken is refused.
                    main.Razdel.SelectedIndex = 1
+                   Assert.Equal(New Date(2008, 3, 1), main.DT2R.Value)
                    UI.Press(main.tBar, main.BtnEdit)
                    main.RNomer.Text = "1"
                    main.BtnYes.PerformClick()

@@ -75,4 +75,5 @@ Public Class MainWindowTests
                End Sub)
     End Sub
 
+
 End Class
