@@ -91,16 +91,23 @@ Public Class FormattableTextBoxColumn : Inherits DataGridTextBoxColumn
         MyBase.Edit(source, rowNum, bounds, [readOnly], instantText, cellIsVisible)
     End Sub
 
+    ' Control.OnValidating, which raises a control's Validating event.
+    Private Shared ReadOnly RaiseValidating As Reflection.MethodInfo = GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
     ''' <summary>
-    ''' Mono's grid commits a cell before its editor's Validating runs: the shown controls are
-    ''' validated first, so that a check on the editor corrects or refuses the typed text. A
-    ''' refused text is not committed, and the editor takes the cell's value back.
+    ''' Mono's grid commits a cell before its editor's Validating runs: the editor is validated
+    ''' first here, so that a check on it corrects or refuses the typed text. A refused text is
+    ''' not committed, and the editor takes the cell's value back.
     ''' </summary>
     Protected Overrides Function Commit(ByVal dataSource As CurrencyManager, ByVal rowNum As Integer) As Boolean
-        If Me.TextBox.Visible AndAlso Not Me.TextBox.FindForm().ValidateChildren() Then
-            Me.TextBox.Text = Me.GetColumnValueAtRow(dataSource, rowNum).ToString
-            Abort(rowNum)
-            Return False
+        If Me.TextBox.Visible Then
+            Dim check As New System.ComponentModel.CancelEventArgs
+            RaiseValidating.Invoke(Me.TextBox, New Object() {check})
+            If check.Cancel Then
+                Me.TextBox.Text = Me.GetColumnValueAtRow(dataSource, rowNum).ToString
+                Abort(rowNum)
+                Return False
+            End If
         End If
         Return MyBase.Commit(dataSource, rowNum)
     End Function

@@ -362,6 +362,8 @@ Partial Public Class frmMain
             AddHandler cm.PositionChanged, AddressOf Me.Position_Changed
             AddHandler mdvOsm.Table.ColumnChanged, AddressOf Me.Col_Changed
             AddHandler mdvOsm.Table.RowDeleted, AddressOf Me.Row_Deleted
+            ' A line typed into the grid's new row counts once it reaches the table.
+            AddHandler mdvOsm.Table.RowChanged, AddressOf Me.Row_Deleted
             TNaimLsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Naim"))
             TNomerLsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Nomer"))
             DT1Lsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "SS"))

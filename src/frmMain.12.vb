@@ -192,6 +192,12 @@ Partial Public Class frmMain
 			TNomerSm.ClearUndo()
 			TNaimSm.ClearUndo()
 		ElseIf PanLsm.Visible Then
+			' The pending cell and the line typed into the grid's new row go into the table first,
+			' so that the totals written below count them.
+			If DgLsm.CurrentRowIndex <> -1 Then
+				DgLsm.EndEdit(CurrentColumn(DgLsm), DgLsm.CurrentRowIndex, False)
+				DgLsm.CurrentRowIndex = DgLsm.CurrentRowIndex
+			End If
 			If TNaimLsm.CanUndo Or TNomerLsm.CanUndo Or Vid.SelectedValue <> mdsSm.Tables(0).Rows(0).Item("Vid") Then
 				mdsSm.Tables(0).Rows(0).BeginEdit()
 				mdsSm.Tables(0).Rows(0).Item("Naim") = TNaimLsm.Text
@@ -440,6 +446,8 @@ Partial Public Class frmMain
 			DT1R.DataBindings.Add(New Binding("Value", mdvR, "SS"))
 			DT2R.DataBindings.Add(New Binding("Value", mdvR, "FS"))
 			RNomer.Tag = ""
+			' Mono's list keeps its items in their old order when a new number moves a section.
+			CType(BindingContext(mdvR), CurrencyManager).Refresh()
 			LsmItog(Razdel.SelectedValue)
 		End Try
 	End Sub

@@ -18,6 +18,15 @@ Public Class EstimatePanelTests
         main.BindingContext(main.DgLsm.DataSource).EndCurrentEdit()
     End Sub
 
+    ''' <summary>Types into a line as a user does: a click in its name cell, then each text and Tab.</summary>
+    Private Sub TypeCells(ByVal main As frmMain, ByVal row As Integer, ByVal ParamArray texts As String())
+        UI.Click(main.DgLsm, row, 3)
+        For Each text As String In texts
+            UI.Type(main.ActiveControl, text)
+            UI.Key(main.ActiveControl, Keys.Tab)
+        Next
+    End Sub
+
     <Fact>
     Public Sub OpenShowsTheEstimateAndHidesTheTree()
         UI.Run(Sub()
@@ -77,13 +86,38 @@ Public Class EstimatePanelTests
                    Dim first As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Общестроительные работы", 0)
                    Dim second As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Оборудование школы", 1)
                    Estimates.Open(main, first)
+                   main.TNomerLsm.Focus()
+                   UI.Type(main.TNomerLsm, "01")
+                   main.TNaimLsm.Focus()
+                   UI.Press(main.tBar, main.BtnSave)
                    UI.Press(main.tBar, main.BtnClose)
                    Estimates.Open(main, second)
-                   Assert.Equal({"Оборудование школы", "Оборудование"}, {main.TNaimLsm.Text, main.Vid.Text})
+                   main.TNomerLsm.Focus()
+                   main.TNaimLsm.Focus()
+                   Assert.Equal({"Оборудование школы", "без номера", "Оборудование"}, {main.TNaimLsm.Text, main.TNomerLsm.Text, main.Vid.Text})
                    UI.Press(main.tBar, main.BtnSave)
                    Dim ds As New DataSet
                    ds.ReadXml("Est/Мои сметы/" & Mid(CStr(second.Tag), 2) & ".0")
                    Assert.Equal({CObj("Оборудование школы"), "1"}, {ds.Tables("Lsm").Rows(0)("Naim"), ds.Tables("Lsm").Rows(0)("Vid")})
+                   Assert.False(ds.Tables("Lsm").Columns.Contains("Nomer") AndAlso CStr(ds.Tables("Lsm").Rows(0)("Nomer")) = "01")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FirstSectionChangeAfterOpeningShowsThatSectionsLines()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Press(main.tBar, main.BtnNew)
+                   main.BtnYes.PerformClick()
+                   main.Razdel.SelectedIndex = 1
+                   TypeLine(main, 0, "Фундамент", 1, 10, 5)
+                   UI.Press(main.tBar, main.BtnSave)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Estimates.Open(main, est)
+                   main.Razdel.SelectedIndex = 1
+                   Assert.Equal({"Фундамент"}, CType(main.DgLsm.DataSource, DataView).Cast(Of DataRowView).Select(Function(r) CStr(r("n"))).ToArray())
                End Sub)
     End Sub
 
@@ -121,8 +155,12 @@ Public Class EstimatePanelTests
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    OpenNew(main)
-                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   ' Name, unit, quantity, the computed cost, work and materials.
+                   TypeCells(main, 0, "Кладка стен", "", "2", "", "100", "50")
                    UI.Press(main.tBar, main.BtnSave)
+                   Assert.Equal({"300", "300"}, {main.S1.Text, main.Sum1.Text})
+                   UI.Press(main.tBar, main.BtnClose)
+                   Assert.Empty(UI.Messages)
                    Dim ds As New DataSet
                    ds.ReadXml("Est/Мои сметы/1.0")
                    Assert.Equal("Кладка стен", ds.Tables("sm").Rows(0)("n"))
@@ -259,12 +297,20 @@ Public Class EstimatePanelTests
                    Dim main As frmMain = UI.NewMain()
                    OpenNew(main)
                    TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Press(main.tBar, main.BtnNew)
+                   main.BtnYes.PerformClick()
+                   main.Razdel.SelectedIndex = 1
+                   TypeLine(main, 0, "Фундамент", 1, 10, 5)
+                   main.Razdel.SelectedIndex = 0
                    UI.Press(main.tBar, main.BtnEdit)
                    main.RNomer.Text = "3"
                    main.TKoef.Text = "1,5"
                    main.BtnYes.PerformClick()
                    Dim line As DataRow = main.mdsSm.Tables("sm").Rows(0)
                    Assert.Equal({CObj(3S), 1.5, 300L, 100L, 400L}, {line("R"), line("kr"), line("s2"), line("s3"), line("s1")})
+                   ' The list item with the renumbered section's name shows its lines.
+                   main.Razdel.SelectedIndex = Enumerable.Range(0, 2).Single(Function(i) main.Razdel.GetItemText(main.Razdel.Items(i)) = "Новый раздел")
+                   Assert.Equal({"Кладка стен"}, CType(main.DgLsm.DataSource, DataView).Cast(Of DataRowView).Select(Function(r) CStr(r("n"))).ToArray())
                End Sub)
     End Sub
     <Fact>
