@@ -2,6 +2,9 @@ Public Class frmAddKf
     Private moResultValue As Object
     Private dv As DataView
     Private dsSpr As New DataSet
+    ' Read as the dialog is made: while it is shown, Mono reports every control of frmK as
+    ' disabled. A disabled BtnDop selects the SprRezerv list, otherwise SprDop.
+    Private ReadOnly rezerv As Boolean = Not frmK.BtnDop.Enabled
 
 #Region "Methods"
     Public Property ResultValue() As Object
@@ -39,9 +42,7 @@ Public Class frmAddKf
         Dim dc As DataColumn
         dsSpr.Clear()
         dsSpr.ReadXmlSchema(fPath & "\dsSpr.xsd")
-        ' A disabled BtnDop on frmK selects the SprRezerv list, otherwise SprDop; the same test
-        ' recurs below and must agree.
-        If Not frmK.BtnDop.Enabled Then
+        If rezerv Then
             EncryptXml(dsSpr, fPath & "\SprRezerv.x")
             Me.Text = " Добавление дополнительных начислений"
         Else
@@ -52,7 +53,7 @@ Public Class frmAddKf
         dc = New DataColumn()
         dc.ColumnName = "v"
         dc.DataType = System.Type.GetType("System.String")
-        If Not frmK.BtnDop.Enabled Then
+        If rezerv Then
             dsSpr.Tables("SprRezerv").Columns.Add(dc)
             dv = New DataView(dsSpr.Tables("SprRezerv"))
         Else
@@ -67,7 +68,7 @@ Public Class frmAddKf
         End If
 
         Dim dt2 As DataView
-        If Not frmK.BtnDop.Enabled Then
+        If rezerv Then
             ' The grid's DataSource must be a DataView whose "k" column holds keys already added.
             dt2 = frmK.dgDop.DataSource
         Else
@@ -78,7 +79,7 @@ Public Class frmAddKf
         ' Removes items already in the grid so none is added twice; only the first match per key
         ' is deleted, and deleted rows drop out of the view.
         For i = 0 To dt2.Count - 1
-            If Not frmK.BtnDop.Enabled Then
+            If rezerv Then
                 dv.RowFilter = "NomerRezerv='" & dt2.Item(i).Item("k") & "'"
             Else
                 dv.RowFilter = "Kod='" & dt2.Item(i).Item("k") & "'"
@@ -87,7 +88,7 @@ Public Class frmAddKf
         Next
         dv.RowFilter = ""
         ChLB.DataSource = dv
-        If Not frmK.BtnDop.Enabled Then
+        If rezerv Then
             ChLB.DisplayMember = "NaimRezerv"
             ChLB.ValueMember = "NomerRezerv"
             Tkr.DataBindings.Add(New System.Windows.Forms.Binding("Text", dv, "RezervPr"))

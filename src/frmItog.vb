@@ -210,7 +210,8 @@ Public Class frmItog
             Vrem.ValueMember = "NomerVr"
             ' This expects a kk=0 row to exist. If there is none, the exception is caught below
             ' and the form shows the "no data" message.
-            Vrem.SelectedValue = dvVr(0).Item("k")
+            ' The list's codes are read as text, and Mono's combo box matches by Equals.
+            Vrem.SelectedValue = CStr(dvVr(0).Item("k"))
             Vrem.Visible = True
             If frmM.Vid.SelectedValue = 2 Then
                 Vrem.Enabled = False

@@ -122,6 +122,47 @@ Public Class EstimatePanelTests
     End Sub
 
     <Fact>
+    Public Sub OtherWorksAreAddedAndTheWindowReopensWithItsBuildings()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   Dim title As String = Nothing
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 itog.Vrem.SelectedIndex = 1
+                                 itog.BtnPr.Focus()
+                                 itog.BtnPr.PerformClick()
+                                 itog.BtnOk.PerformClick()
+                             End Sub)
+                   UI.Answer(Sub(f)
+                                 Dim add As frmAddKf = CType(f, frmAddKf)
+                                 title = add.Text
+                                 add.ChLB.SelectedIndex = 0
+                                 add.ChLB.SetItemChecked(0, True)
+                                 add.Tkr.Focus()
+                                 UI.Type(add.Tkr, "500")
+                                 add.BtnOkAdd.Focus()
+                                 add.BtnOkAdd.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal(" Добавление прочих работ и затрат", title)
+                   Dim other As DataRow = main.mdsSm.Tables("dn").Select("kk=1").Single()
+                   Assert.Equal(500L, other("s"))
+                   ' Opened again, it shows the chosen temporary buildings and closes cleanly.
+                   Dim shown As String = Nothing
+                   UI.Answer(Sub(f)
+                                 shown = CType(f, frmItog).Vrem.Text
+                                 CType(f, frmItog).BtnOk.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal("Промышленные здания", shown)
+                   Assert.Empty(UI.Messages)
+                   Assert.True(main.Enabled)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub NewSectionTakesTheNextNumberAndItsIndex()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
