@@ -5,13 +5,14 @@ Public Class CustDataGrid
     Private Const WM_HSCROLL As Integer = &H114
 
     ''' <summary>
-    ''' The current row as the code uses it: -1 while the list is empty, where Mono's grid says 0;
-    ''' setting it ends the edit of the row, which Mono's grid leaves open.
+    ''' The current row as the code uses it: -1 while the list is empty, where Mono's grid says 0,
+    ''' and the last row after the last row was deleted, where Mono's grid stays on the new-row
+    ''' line; setting it ends the edit of the row, which Mono's grid leaves open.
     ''' </summary>
     Public Shadows Property CurrentRowIndex() As Integer
         Get
-            If Not Me.DataSource Is Nothing AndAlso Me.BindingContext(Me.DataSource, Me.DataMember).Count = 0 Then Return -1
-            Return MyBase.CurrentRowIndex
+            If Me.DataSource Is Nothing Then Return MyBase.CurrentRowIndex
+            Return Math.Min(MyBase.CurrentRowIndex, Me.BindingContext(Me.DataSource, Me.DataMember).Count - 1)
         End Get
         Set(ByVal value As Integer)
             MyBase.CurrentRowIndex = value

@@ -77,4 +77,31 @@ Public Class ServiceTests
                    Assert.Equal(2.5, CDbl(ds.Tables("SprVrem").Rows(0)("VremPr")))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub DeletingTheLastRowOfAListLeavesNoRowBehind()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   UI.Answer(Sub(f)
+                                 Dim spr As frmSpr = CType(f, frmSpr)
+                                 Dim rows As Integer = CType(spr.dg.DataSource, DataView).Count
+                                 ' A click on the last row's header selects it; then Delete and Ok.
+                                 Dim header As Drawing.Rectangle = spr.dg.GetCellBounds(rows - 1, 1)
+                                 Dim e As New MouseEventArgs(MouseButtons.Left, 1, 5, header.Y + header.Height \ 2, 0)
+                                 For Each name As String In {"OnMouseDown", "OnMouseUp"}
+                                     GetType(DataGrid).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(spr.dg, New Object() {e})
+                                 Next
+                                 UI.Answer(DialogResult.Yes)
+                                 UI.Key(spr.dg, Keys.Delete)
+                                 spr.BtnOk.Focus()
+                                 spr.BtnOk.PerformClick()
+                             End Sub)
+                   main.MenuDop.PerformClick()
+                   Dim ds As New DataSet
+                   ds.ReadXmlSchema("Est/dsSpr.xsd")
+                   ds.ReadXml("Est/SprDop.x")
+                   Assert.Equal({"Проектные и изыскательские работы", "Технический надзор"}, ds.Tables("SprDop").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("NaimDop"))).ToArray())
+               End Sub)
+    End Sub
+
 End Class
