@@ -30,6 +30,18 @@ Public Class BookTests
         Return modPublicVar.frmBBF
     End Function
 
+    ''' <summary>Opens the search window's first branch down to its group.</summary>
+    Private Function FirstGroup(ByVal found As frmBBFin) As TreeNode
+        Dim node As TreeNode = found.TreeBBF.Nodes(0)
+        Do
+            found.TreeBBF.SelectedNode = node
+            node.Expand()
+            Application.DoEvents()
+            If node.Nodes.Count = 0 Then Return node
+            node = node.Nodes(0)
+        Loop
+    End Function
+
     <Fact>
     Public Sub BrowsingAPartGrowsTheTreeAndListsChildren()
         UI.Run(Sub()
@@ -220,14 +232,7 @@ Public Class BookTests
                    Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
                    Dim book As frmBook = Browse(main)
                    Dim found As frmBBFin = Search(book, "1.0101001")
-                   Dim node As TreeNode = found.TreeBBF.Nodes(0)
-                   Do
-                       found.TreeBBF.SelectedNode = node
-                       node.Expand()
-                       Application.DoEvents()
-                       If node.Nodes.Count = 0 Then Exit Do
-                       node = node.Nodes(0)
-                   Loop
+                   Dim node As TreeNode = FirstGroup(found)
                    Assert.Equal("Разработка грунта экскаватором в отвал", node.Text)
                    UI.Press(found.TBarBBF, found.BtnInsBBF)
                    Assert.Equal("Выбранная позиция вставлена!", UI.Messages.Last())
@@ -255,14 +260,7 @@ Public Class BookTests
                    Dim main As frmMain = UI.NewMain()
                    Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
                    Dim found As frmBBFin = Search(Browse(main), "1.0101001")
-                   Dim node As TreeNode = found.TreeBBF.Nodes(0)
-                   Do
-                       found.TreeBBF.SelectedNode = node
-                       node.Expand()
-                       Application.DoEvents()
-                       If node.Nodes.Count = 0 Then Exit Do
-                       node = node.Nodes(0)
-                   Loop
+                   FirstGroup(found)
                    UI.Click(found.DgBBF, 1, 6)
                    Assert.Equal("1.0101001-02/1", found.DgPF(0, 1))
                    UI.Click(found.DgPF, 1, 0)
