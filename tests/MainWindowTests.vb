@@ -76,4 +76,5 @@ Public Class MainWindowTests
     End Sub
 
 
+
 End Class
