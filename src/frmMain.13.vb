@@ -173,7 +173,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub Row_Deleted(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
-        LsmItog(Razdel.SelectedValue)
+        ' Also raised by RowChanged: only a line added to the table changes the totals there.
+        If e.Action = DataRowAction.Delete Or e.Action = DataRowAction.Add Then LsmItog(Razdel.SelectedValue)
     End Sub
 
     Private Sub FormatGridRow(ByVal sender As Object, ByVal e As DataGridFormatCellEventArgs)
