@@ -286,8 +286,7 @@ Public Class BookTests
     ''' <summary>A double click on a list's item: the item is selected, then the list's DoubleClick.</summary>
     Private Sub DoubleClick(ByVal list As ListView, ByVal item As Integer)
         list.Items(item).Selected = True
-        GetType(ListView).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, New Object() {EventArgs.Empty})
-        Application.DoEvents()
+        UI.DoubleClick(list)
     End Sub
 
     ''' <summary>Whether the grid draws the column: a cell of it has a width and a click there hits it.</summary>

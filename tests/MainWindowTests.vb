@@ -69,7 +69,7 @@ Public Class MainWindowTests
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    main.TreeDB.SelectedNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
-                   GetType(TreeView).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.TreeDB, New Object() {EventArgs.Empty})
+                   UI.DoubleClick(main.TreeDB)
                    Assert.True(main.PanLsm.Visible)
                    Assert.Equal("Смета", main.TNaimLsm.Text)
                End Sub)

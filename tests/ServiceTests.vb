@@ -87,10 +87,7 @@ Public Class ServiceTests
                                  Dim rows As Integer = CType(spr.dg.DataSource, DataView).Count
                                  ' A click on the last row's header selects it; then Delete and Ok.
                                  Dim header As Drawing.Rectangle = spr.dg.GetCellBounds(rows - 1, 1)
-                                 Dim e As New MouseEventArgs(MouseButtons.Left, 1, 5, header.Y + header.Height \ 2, 0)
-                                 For Each name As String In {"OnMouseDown", "OnMouseUp"}
-                                     GetType(DataGrid).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(spr.dg, New Object() {e})
-                                 Next
+                                 UI.ClickAt(spr.dg, 5, header.Y + header.Height \ 2)
                                  UI.Answer(DialogResult.Yes)
                                  UI.Key(spr.dg, Keys.Delete)
                                  spr.BtnOk.Focus()

@@ -81,11 +81,22 @@ Public Module UI
     Public Sub Click(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
         Application.DoEvents()
         Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
-        Cursor.Position = grid.PointToScreen(e.Location)
+        ClickAt(grid, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+    End Sub
+
+    ''' <summary>A mouse click at a point of the control, with the pointer moved there.</summary>
+    Public Sub ClickAt(ByVal target As Control, ByVal x As Integer, ByVal y As Integer)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        Cursor.Position = target.PointToScreen(e.Location)
         For Each name As String In {"OnMouseDown", "OnMouseUp", "OnClick", "OnMouseClick"}
-            GetType(DataGrid).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {e})
+            GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {e})
         Next
+    End Sub
+
+    ''' <summary>The control's DoubleClick, as a double click raises it.</summary>
+    Public Sub DoubleClick(ByVal target As Control)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {EventArgs.Empty})
+        Application.DoEvents()
     End Sub
 
     ''' <summary>A key pressed in the control, as the message loop hands it on: WM_KEYDOWN, then WM_KEYUP.</summary>
