@@ -202,6 +202,8 @@ Public Class frmBBFin
             RefreshRow(DgPF.CurrentRowIndex)
         End If
         If DgBBF.VisibleRowCount > 0 And DgBBF.CurrentRowIndex <> -1 Then
+            ' Corrections belong to part 1 indicators only (column 0), as in the book.
+            If DgBBF(DgBBF.CurrentRowIndex, 0) <> 1 Then Exit Sub
             modaP.SelectCommand.Parameters(0).Value = DgBBF(DgBBF.CurrentRowIndex, 1)
             modaP.SelectCommand.Parameters(1).Value = DgBBF(DgBBF.CurrentRowIndex, 2)
             modaP.SelectCommand.Parameters(2).Value = DgBBF(DgBBF.CurrentRowIndex, 3)
@@ -434,6 +436,9 @@ Public Class frmBBFin
         TBarBBF.Buttons(6).Visible = False
         Sp2BBF.Visible = False
         ListBBF.Visible = True
+        ' Setting the current row above opens the cell editor again, and Mono shows it over the
+        ' grid when the grid is shown for the next group: it is closed before the grid hides.
+        If DgBBF.Visible AndAlso DgBBF.CurrentRowIndex <> -1 Then DgBBF.EndEdit(CurrentColumn(DgBBF), DgBBF.CurrentRowIndex, False)
         DgBBF.Visible = False
         DgPF.Visible = False
         TNaim.Visible = False
@@ -816,6 +821,9 @@ Public Class frmBBFin
             'вставка поправок
             If DgPF.Visible AndAlso Not DgPF.DataSource Is Nothing Then
                 vi = CType(DgPF.DataSource, DataView)
+                ' Mono's grid fails when the filter has emptied its list and clearing it fills the
+                ' list again: DgPF is bound again after the filter is cleared.
+                DgPF.DataSource = Nothing
                 vi.RowFilter = "v=true"
                 For i = 0 To vi.Count - 1
                     rowv = vi0.AddNew()
@@ -834,6 +842,7 @@ Public Class frmBBFin
                     rowv.EndEdit()
                 Next
                 vi.RowFilter = ""
+                DgPF.DataSource = vi
             End If
             frmM.DgLsm(rowindex0 + 1, 5) = 1 'замечание
             frmM.DgLsm.EndEdit(CurrentColumn(frmM.DgLsm), frmM.DgLsm.CurrentRowIndex, False)

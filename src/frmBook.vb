@@ -519,6 +519,10 @@ Public Class frmBook
             Me.TBarBB.Buttons(6).Visible = False
             Me.Sp2BB.Visible = False
             Me.ListBB.Visible = True
+            ' Setting the current row above opens the cell editor again, and Mono shows it over the
+            ' grid when the grid is shown for the next group: it is closed before the grids hide.
+            If Me.DgBB.Visible AndAlso Me.DgBB.CurrentRowIndex <> -1 Then DgBB.EndEdit(CurrentColumn(DgBB), DgBB.CurrentRowIndex, False)
+            If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
             Me.DgBB.Visible = False
             Me.DgP.Visible = False
             Me.TNaim.Visible = False
@@ -1035,6 +1039,9 @@ Public Class frmBook
                 drvn.EndEdit()
                 If DgP.Visible AndAlso DgP.DataSource IsNot Nothing Then
                     Dim drvP As DataView = CType(Me.DgP.DataSource, DataView)
+                    ' Mono's grid fails when the filter has emptied its list and clearing it fills
+                    ' the list again: DgP is bound again after the filter is cleared.
+                    DgP.DataSource = Nothing
                     drvP.RowFilter = IIf(Me.DgP.CaptionText = "Выбор поправок", "v=true", "vv=true")
                     For i = 0 To drvP.Count - 1
                         If DgP.CaptionText = "Выбор поправок" Then
@@ -1085,6 +1092,7 @@ Public Class frmBook
                         End If
                     Next
                     drvP.RowFilter = ""
+                    DgP.DataSource = drvP
                 End If
                 ' Column 5 is set on the row just past the old current position. With no current
                 ' row, nRow is -1, so that is row 0.

@@ -14,7 +14,7 @@ Public Class BookTests
     End Function
 
     ''' <summary>Searches the book through frmFind by a code, or else by two words with И.</summary>
-    Private Function Search(ByVal book As frmBook, ByVal code As String, Optional ByVal word1 As String = "", Optional ByVal word2 As String = "") As frmBBFin
+    Private Function Search(ByVal book As frmBook, ByVal code As String, Optional ByVal word1 As String = "", Optional ByVal word2 As String = "", Optional ByVal eitherWord As Boolean = False) As frmBBFin
         UI.Answer(Sub(f)
                       Dim find As frmFind = CType(f, frmFind)
                       find.rbShifr.Checked = code <> ""
@@ -22,7 +22,7 @@ Public Class BookTests
                       find.tShifr.Text = code
                       find.tNaim1.Text = word1
                       find.tNaim2.Text = word2
-                      find.usl.SelectedIndex = 0
+                      find.usl.SelectedIndex = If(eitherWord, 1, 0)
                       find.BtnOk.PerformClick()
                       f.Close()
                   End Sub)
@@ -30,9 +30,9 @@ Public Class BookTests
         Return modPublicVar.frmBBF
     End Function
 
-    ''' <summary>Opens the search window's first branch down to its group.</summary>
-    Private Function FirstGroup(ByVal found As frmBBFin) As TreeNode
-        Dim node As TreeNode = found.TreeBBF.Nodes(0)
+    ''' <summary>Opens the search window's first branch, or that of another part, down to its group.</summary>
+    Private Function FirstGroup(ByVal found As frmBBFin, Optional ByVal part As Integer = 0) As TreeNode
+        Dim node As TreeNode = found.TreeBBF.Nodes(part)
         Do
             found.TreeBBF.SelectedNode = node
             node.Expand()
@@ -266,6 +266,67 @@ Public Class BookTests
                    UI.Click(found.DgPF, 1, 0)
                    UI.Press(found.TBarBBF, found.BtnInsBBF)
                    Assert.Equal({"1.0101001-02", "1.0101001-02/2"}, main.mdsSm.Tables("sm").Select("", "nom").Select(Function(r) CStr(r("p"))).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnotherIndicatorAfterAnInsertReloadsItsCorrections()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   ' Inserted with no box checked, so the filter of checked corrections empties the grid.
+                   Dim book As frmBook = Browse(main, 0, 0, 0, 0, 0, 0)
+                   UI.Press(book.TBarBB, book.BtnInsBB)
+                   UI.Click(book.DgBB, 1, 6)
+                   Assert.Equal("1.0101001-02/1", book.DgP(0, 1))
+                   Dim found As frmBBFin = Search(book, "1.0101001")
+                   FirstGroup(found)
+                   UI.Press(found.TBarBBF, found.BtnInsBBF)
+                   UI.Click(found.DgBBF, 1, 6)
+                   Assert.Equal("1.0101001-02/1", found.DgPF(0, 1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchWindowShowsAndInsertsNoCorrectionsForPartTwo()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   Dim found As frmBBFin = Search(Browse(main, 0, 0, 0, 0, 0, 0), "", "грунт", "кирпич", True)
+                   Assert.Equal("Стены кирпичные с утеплением", FirstGroup(found, 1).Text)
+                   UI.Click(found.DgBBF, 1, 6)
+                   Assert.False(found.DgPF.Visible)
+                   UI.Press(found.TBarBBF, found.BtnInsBBF)
+                   Assert.Equal({"2.0101001-02"}, main.mdsSm.Tables("sm").Select("").Select(Function(r) CStr(r("p"))).ToArray())
+                   ' Through part 1's node to its group, no cell editor is left over the grid.
+                   FirstGroup(found)
+                   Assert.Empty(StaleEditors(found.DgBBF))
+               End Sub)
+    End Sub
+
+    ''' <summary>Texts of the grid's cell editors that show, other than the current cell's.</summary>
+    Private Function StaleEditors(ByVal grid As DataGrid) As String()
+        Return grid.Controls.OfType(Of DataGridTextBox).Where(Function(t) t.Visible AndAlso t.Text <> CStr(grid(grid.CurrentCell))).Select(Function(t) t.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub NoCellEditorIsLeftOverTheGridsAfterANodeThatIsNotAGroup()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 1, 0, 0, 0, 0, 0)
+                   UI.Click(book.DgBB, 1, 6)
+                   Dim node As Drawing.Rectangle = book.TreeBB.Nodes(2).Bounds
+                   UI.ClickAt(book.TreeBB, node.X + 5, node.Y + 5)
+                   DoubleClick(book.ListBB, 2)
+                   Assert.Equal("Котельная", book.TreeBB.SelectedNode.Text)
+                   Assert.Empty(StaleEditors(book.DgBB))
+                   ' The lower grid's editor likewise, from a part 1 group to an analogue.
+                   Browse(main, 0, 1, 0, 0, 0, 1)
+                   UI.Click(book.DgP, 1, 1)
+                   UI.ClickAt(book.TreeBB, node.X + 5, book.TreeBB.Nodes(2).Bounds.Y + 5)
+                   DoubleClick(book.ListBB, 0)
+                   Assert.Equal("Жилой дом 5 этажей", book.TreeBB.SelectedNode.Text)
+                   Assert.Empty(StaleEditors(book.DgP))
                End Sub)
     End Sub
 
