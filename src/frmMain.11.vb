@@ -288,8 +288,10 @@ Partial Public Class frmMain
             mdsSm.AcceptChanges()
             Me.DgSmeta.DataSource = mdvOsm
             OsmItog()
-            TNaimSm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Naim"))
-            TNomerSm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Nomer"))
+            ' The boxes only show the name and number: ZapGL writes them once edited. Mono's binding
+            ' would write them back, unchanged, at every focus change, which counts as a change.
+            TNaimSm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Naim", False, DataSourceUpdateMode.Never))
+            TNomerSm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Nomer", False, DataSourceUpdateMode.Never))
             DTSm1.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "SS"))
             DTSm2.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "FS"))
             Me.RegOsm.Text = Me.Reg.Text
@@ -364,8 +366,10 @@ Partial Public Class frmMain
             AddHandler mdvOsm.Table.RowDeleted, AddressOf Me.Row_Deleted
             ' A line typed into the grid's new row counts once it reaches the table.
             AddHandler mdvOsm.Table.RowChanged, AddressOf Me.Row_Deleted
-            TNaimLsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Naim"))
-            TNomerLsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Nomer"))
+            ' The boxes only show the name and number: ZapGL writes them once edited. Mono's binding
+            ' would write them back, unchanged, at every focus change, which counts as a change.
+            TNaimLsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Naim", False, DataSourceUpdateMode.Never))
+            TNomerLsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "Nomer", False, DataSourceUpdateMode.Never))
             DT1Lsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "SS"))
             DT2Lsm.DataBindings.Add(New Binding("Text", mdsSm.Tables(0), "FS"))
             Vid.DataSource = mdtvid

@@ -8,6 +8,8 @@ Partial Public Class frmMain
 		Dim tmpvid As Byte = Vid.SelectedValue
 		'Сохраняем грида
 		mdsSm.AcceptChanges()
+		' Mono's list of sections loses its selection when the view is reset; its position stays.
+		Razdel.SelectedIndex = BindingContext(mdvR).Position
 
 		If Not DgLsm.Enabled Then
 			'с гридом лок. смет. расчетов
@@ -446,8 +448,10 @@ Partial Public Class frmMain
 			DT1R.DataBindings.Add(New Binding("Value", mdvR, "SS"))
 			DT2R.DataBindings.Add(New Binding("Value", mdvR, "FS"))
 			RNomer.Tag = ""
-			' Mono's list keeps its items in their old order when a new number moves a section.
+			' Mono's list keeps its items in their old order when a new number moves a section, and
+			' loses its selection when refreshed; its position stays.
 			CType(BindingContext(mdvR), CurrencyManager).Refresh()
+			Razdel.SelectedIndex = BindingContext(mdvR).Position
 			LsmItog(Razdel.SelectedValue)
 		End Try
 	End Sub

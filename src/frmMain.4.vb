@@ -556,7 +556,7 @@ Partial Public Class frmMain
         Me.BtnDo.Cursor = System.Windows.Forms.Cursors.Hand
         Me.BtnDo.Location = New System.Drawing.Point(88, 390)
         Me.BtnDo.Name = "BtnDo"
-        Me.BtnDo.Size = New System.Drawing.Size(80, 20)
+        Me.BtnDo.Size = New System.Drawing.Size(80, 23)
         Me.BtnDo.TabIndex = 8
         Me.BtnDo.Text = "Старт"
         Me.BtnDo.Visible = False
@@ -632,7 +632,7 @@ Partial Public Class frmMain
         Me.BtnOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.BtnOk.Location = New System.Drawing.Point(516, 40)
         Me.BtnOk.Name = "BtnOk"
-        Me.BtnOk.Size = New System.Drawing.Size(88, 20)
+        Me.BtnOk.Size = New System.Drawing.Size(88, 23)
         Me.BtnOk.TabIndex = 5
         Me.BtnOk.Text = "Изменить"
         '

@@ -394,4 +394,37 @@ Public Class EstimatePanelTests
                    Assert.Equal({"300", "0"}, {CStr(line("SumSMR")), CStr(line("SumOB"))})
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ClosingRightAfterASaveAsksNothing()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   main.TNaimLsm.Focus()
+                   UI.Type(main.TNaimLsm, "Смета 2")
+                   UI.Click(main.tBar, main.BtnSave)
+                   UI.Click(main.tBar, main.BtnClose)
+                   Assert.Empty(UI.Messages)
+                   Assert.False(main.PanLsm.Visible)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SectionStaysSelectedAfterOkAndSaveAndTakesTheInsertedLine()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeCells(main, 0, "Кладка стен", "", "2", "", "100", "50")
+                   UI.Click(main.tBar, main.BtnNew)
+                   main.BtnYes.PerformClick()
+                   Assert.Equal("Новый раздел", main.Razdel.Text)
+                   UI.Click(main.tBar, main.BtnSave)
+                   Assert.Equal(1S, main.Razdel.SelectedValue)
+                   Dim lines As DataView = CType(main.DgLsm.DataSource, DataView)
+                   Dim count As Integer = lines.Count
+                   UI.Click(main.DgLsm, 0, 3)
+                   main.MSmIns.PerformClick()
+                   Assert.Equal(count + 1, lines.Count)
+               End Sub)
+    End Sub
 End Class

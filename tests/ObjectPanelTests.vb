@@ -70,4 +70,27 @@ Public Class ObjectPanelTests
                    Assert.Equal(2, ds.Tables("OsmStroki").Rows.Count)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ClosingRightAfterASaveAsksNothingAndAChangeIsAsked()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim obj As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbOb", "Школа")
+                   Estimates.Open(main, obj)
+                   main.TNaimSm.Focus()
+                   UI.Type(main.TNaimSm, "Школа 2")
+                   main.TNomerSm.Focus()
+                   UI.Type(main.TNomerSm, "7")
+                   UI.Click(main.tBar, main.BtnSave)
+                   UI.Click(main.tBar, main.BtnClose)
+                   Assert.Empty(UI.Messages)
+                   Assert.False(main.PanSm.Visible)
+                   Estimates.Open(main, main.TreeDB.Nodes(0).Nodes(0))
+                   main.TNaimSm.Focus()
+                   UI.Type(main.TNaimSm, "Школа 3")
+                   UI.Answer(DialogResult.No)
+                   UI.Click(main.tBar, main.BtnClose)
+                   Assert.Equal({"Сохранить изменения в объекте?"}, UI.Messages)
+               End Sub)
+    End Sub
 End Class

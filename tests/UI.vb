@@ -71,6 +71,16 @@ Public Module UI
         m.Invoke(bar, New Object() {New ToolBarButtonClickEventArgs(button)})
     End Sub
 
+    ''' <summary>A mouse click on a toolbar button through the toolbar's window procedure, where
+    ''' Mono's toolbar also takes the focus and so validates the control that had it.</summary>
+    Public Sub Click(ByVal bar As ToolBar, ByVal button As ToolBarButton)
+        Application.DoEvents()
+        Dim r As Drawing.Rectangle = button.Rectangle
+        Dim at As Integer = (r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2)
+        Send(bar, &H201, 1, at)
+        Send(bar, &H202, 0, at)
+    End Sub
+
     ''' <summary>Calls a form's own event handler by name.</summary>
     Public Sub Handle(ByVal target As Object, ByVal name As String, Optional ByVal e As EventArgs = Nothing)
         Dim m As Reflection.MethodInfo = target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
@@ -112,10 +122,10 @@ Public Module UI
         Next
     End Sub
 
-    ' What Mono's message loop does with a key message: the control's preprocessing, then its
-    ' window procedure unless the preprocessing took the message.
-    Private Sub Send(ByVal target As Control, ByVal msg As Integer, ByVal wParam As Integer)
-        Dim args As Object() = {Message.Create(target.Handle, msg, New IntPtr(wParam), IntPtr.Zero)}
+    ' What Mono's message loop does with a key or mouse message: the control's preprocessing, then
+    ' its window procedure unless the preprocessing took the message.
+    Private Sub Send(ByVal target As Control, ByVal msg As Integer, ByVal wParam As Integer, Optional ByVal lParam As Integer = 0)
+        Dim args As Object() = {Message.Create(target.Handle, msg, New IntPtr(wParam), New IntPtr(lParam))}
         Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Dim state As Object = GetType(Control).GetMethod("PreProcessControlMessageInternal", flags).Invoke(target, args)
         If CType(state, PreProcessControlState) <> PreProcessControlState.MessageProcessed Then
