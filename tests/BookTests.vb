@@ -323,7 +323,8 @@ Public Class BookTests
                    ' The lower grid's editor likewise, from a part 1 group to an analogue.
                    Browse(main, 0, 1, 0, 0, 0, 1)
                    UI.Click(book.DgP, 1, 1)
-                   UI.ClickAt(book.TreeBB, node.X + 5, book.TreeBB.Nodes(2).Bounds.Y + 5)
+                   node = book.TreeBB.Nodes(2).Bounds
+                   UI.ClickAt(book.TreeBB, node.X + 5, node.Y + 5)
                    DoubleClick(book.ListBB, 0)
                    Assert.Equal("Жилой дом 5 этажей", book.TreeBB.SelectedNode.Text)
                    Assert.Empty(StaleEditors(book.DgP))
