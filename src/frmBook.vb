@@ -337,6 +337,10 @@ Public Class frmBook
             DgP.CurrentCell = New DataGridCell(DgP.CurrentRowIndex, 1)
             Call RefreshRow(DgP.CurrentRowIndex)
         End If
+        ' Setting the current cells above opens the cell editors again, and Mono shows them over the
+        ' grids when they are shown for a later group: they are closed before either branch hides them.
+        If Me.DgBB.Visible AndAlso Me.DgBB.CurrentRowIndex <> -1 Then DgBB.EndEdit(CurrentColumn(DgBB), DgBB.CurrentRowIndex, False)
+        If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
         If Mid(selNode.Tag, 1, 1) = "T" Then
             If Me.DgBB.Visible = True Then
             Else
@@ -519,10 +523,6 @@ Public Class frmBook
             Me.TBarBB.Buttons(6).Visible = False
             Me.Sp2BB.Visible = False
             Me.ListBB.Visible = True
-            ' Setting the current row above opens the cell editor again, and Mono shows it over the
-            ' grid when the grid is shown for the next group: it is closed before the grids hide.
-            If Me.DgBB.Visible AndAlso Me.DgBB.CurrentRowIndex <> -1 Then DgBB.EndEdit(CurrentColumn(DgBB), DgBB.CurrentRowIndex, False)
-            If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
             Me.DgBB.Visible = False
             Me.DgP.Visible = False
             Me.TNaim.Visible = False

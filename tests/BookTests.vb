@@ -331,6 +331,36 @@ Public Class BookTests
                End Sub)
     End Sub
 
+    ''' <summary>A click on the node, scrolled into view, as the user clicks it.</summary>
+    Private Sub ClickNode(ByVal node As TreeNode)
+        node.EnsureVisible()
+        Application.DoEvents()
+        Dim r As Drawing.Rectangle = node.Bounds
+        UI.ClickAt(node.TreeView, r.X + 5, r.Y + 5)
+    End Sub
+
+    <Fact>
+    Public Sub NoCellEditorIsLeftOverTheLowerGridAfterAPartTwoGroup()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 1, 0, 0, 0, 0, 0)
+                   Dim walls As TreeNode = book.TreeBB.SelectedNode
+                   Dim foundations As TreeNode = Browse(main, 0, 1, 0, 0, 0, 1).TreeBB.SelectedNode
+                   ' A part 1 correction, the part 2 group, then an analogue with its elements.
+                   UI.Click(book.DgP, 1, 1)
+                   ClickNode(walls)
+                   ClickNode(book.TreeBB.Nodes(2))
+                   DoubleClick(book.ListBB, 0)
+                   Assert.Equal("Жилой дом 5 этажей", book.TreeBB.SelectedNode.Text)
+                   Assert.Empty(StaleEditors(book.DgP))
+                   ' The other way round: the analogue's element, the part 2 group, the part 1 group.
+                   ClickNode(walls)
+                   ClickNode(foundations)
+                   Assert.True(book.DgP.Visible)
+                   Assert.Empty(StaleEditors(book.DgP))
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub SearchWithoutMatchesSaysSoAndClosingReturnsToTheBook()
         UI.Run(Sub()
