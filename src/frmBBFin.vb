@@ -151,7 +151,9 @@ Public Class frmBBFin
         DgPF.Visible = False
         TNaim.Visible = False
 
-        frmFindBB.Hide()
+        ' Mono enables the windows that ShowDialog disabled only when the dialog closes, not when it
+        ' hides: a result closes it, which hides it as before.
+        frmFindBB.DialogResult = DialogResult.Cancel
         frmFindBB.Cursor = Cursors.Default
     End Sub
 

@@ -362,6 +362,34 @@ Public Class BookTests
     End Sub
 
     <Fact>
+    Public Sub EstimateTakesTypingAndSavesWhileSearchResultsAreOpen()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   Estimates.Open(main, est)
+                   ' The search dialog is left to the program, as the user leaves it after Ok.
+                   Dim search As Action(Of Form) = Sub(f)
+                                                       CType(f, frmFind).tNaim1.Text = "грунт"
+                                                       CType(f, frmFind).BtnOk.PerformClick()
+                                                   End Sub
+                   UI.Answer(search)
+                   UI.Press(Browse(main).TBarBB, modPublicVar.frmBB.BtnFindBB)
+                   ' In the first search, and in one made again after the results window is closed.
+                   For Each name As String In {"Смета 2", "Смета 3"}
+                       If name = "Смета 3" Then
+                           UI.Answer(search)
+                           modPublicVar.frmBBF.Close()
+                           Assert.NotNull(modPublicVar.frmBBF)
+                       End If
+                       main.TNaimLsm.Focus()
+                       UI.Type(main.TNaimLsm, name)
+                       UI.Click(main.tBar, main.BtnSave)
+                       Assert.Equal(name, est.Text)
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SearchWithoutMatchesSaysSoAndClosingReturnsToTheBook()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
