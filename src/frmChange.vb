@@ -54,9 +54,9 @@ Public Class frmChange
     Private Sub BtnFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnFolder.Click
         Dialog.InitialDirectory = iDir.Text
         Dialog.ShowDialog()
+        ' An empty FileName means no file was picked, and the folder and the tree are left unchanged.
+        If Dialog.FileName = "" Then Exit Sub
         chPath = Dialog.FileName
-        ' An empty FileName means no file was picked, and the tree is left unchanged.
-        If chPath = "" Then Exit Sub
         ' Drop the 7 characters of "\info.x" to get the folder. For example, "C:\Обмен\info.x"
         ' becomes "C:\Обмен".
         iDir.Text = Dialog.FileName.Substring(0, Len(Dialog.FileName) - 7)

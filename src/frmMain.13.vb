@@ -109,6 +109,8 @@ Partial Public Class frmMain
             Dim view As DataView = Me.DgLsm.DataSource
             If Razdel.SelectedValue <> Nothing Then
                 view.RowFilter = "R=" & Razdel.SelectedValue  'установка фильтра раздела 
+                ' Mono's grid draws its rows again after a reset only when their count changes.
+                DgLsm.Invalidate()
                 LsmItog(Razdel.SelectedValue)
             End If
         End If

@@ -427,4 +427,35 @@ Public Class EstimatePanelTests
                    Assert.Equal(count + 1, lines.Count)
                End Sub)
     End Sub
+
+    ''' <summary>The control as it shows on the screen.</summary>
+    Private Function Shot(ByVal c As Control) As Byte()
+        Application.DoEvents()
+        Using bmp As New Drawing.Bitmap(c.Width, c.Height), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp), png As New MemoryStream
+            g.CopyFromScreen(c.PointToScreen(Drawing.Point.Empty), Drawing.Point.Empty, c.Size)
+            bmp.Save(png, Drawing.Imaging.ImageFormat.Png)
+            Return png.ToArray()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ClickedSectionShowsItsOwnLinesBesideOneOfEqualLength()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = OpenNew(main)
+                   TypeCells(main, 0, "Кладка стен", "", "2", "", "100", "50")
+                   UI.Click(main.tBar, main.BtnNew)
+                   main.BtnYes.PerformClick()
+                   Dim second As Drawing.Rectangle = main.Razdel.GetItemRectangle(1)
+                   UI.ClickAt(main.Razdel, second.X + 5, second.Y + 5)
+                   TypeCells(main, 0, "Фундамент", "", "1", "", "10", "5")
+                   UI.Click(main.tBar, main.BtnSave)
+                   UI.Click(main.tBar, main.BtnClose)
+                   Estimates.Open(main, est)
+                   ' The grid on the screen changes with the section, as the lines it holds do.
+                   Dim first As Byte() = Shot(main.DgLsm)
+                   UI.ClickAt(main.Razdel, second.X + 5, second.Y + 5)
+                   Assert.NotEqual(first, Shot(main.DgLsm))
+               End Sub)
+    End Sub
 End Class

@@ -102,4 +102,31 @@ Public Class ExchangeTests
                    Assert.Equal(0, imported.Nodes.Count)
                End Sub)
     End Sub
+    <Fact>
+    Public Sub CancelledFolderPickKeepsTheFolderAndTheEarlierImport()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Export(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Ремонт кровли"))
+                   Dim importFirst As Action(Of frmChange, DialogResult) = Sub(change, answer)
+                                                                               change.TreeDB.SelectedNode = change.TreeDB.Nodes(0).Nodes(0)
+                                                                               UI.Answer(answer)
+                                                                               change.BtnDo.PerformClick()
+                                                                           End Sub
+                   Import(main, Sub(change) importFirst(change, DialogResult.Yes))
+                   ' The folder button, then Cancel in the file dialog: No changes nothing, Yes imports again.
+                   Import(main, Sub(change)
+                                    Dim folder As String = change.iDir.Text
+                                    UI.Answer(DialogResult.Cancel)
+                                    change.BtnFolder.PerformClick()
+                                    Assert.Equal(folder, change.iDir.Text)
+                                    UI.Messages.Clear()
+                                    importFirst(change, DialogResult.No)
+                                    Assert.Equal({"0 0 Ремонт кровли"}, Rows("Est/Импорт/info.x"))
+                                    importFirst(change, DialogResult.Yes)
+                                End Sub)
+                   Assert.Equal({"Импорт сметы - Ремонт кровли?", "Импорт сметы - Ремонт кровли?", "Импорт произведен!"}, UI.Messages.ToArray())
+                   Assert.Equal(2, Rows("Est/Импорт/info.x").Length)
+                   Assert.True(File.Exists("Est/Импорт/1.0"))
+               End Sub)
+    End Sub
 End Class
