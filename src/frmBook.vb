@@ -329,6 +329,10 @@ Public Class frmBook
         If Me.DgBB.Visible AndAlso Me.DgBB.CurrentRowIndex <> -1 Then
             DgBB.EndEdit(CurrentColumn(DgBB), DgBB.CurrentRowIndex, False)
             DgBB.CurrentRowIndex = DgBB.CurrentRowIndex
+            ' Setting the current row opens the cell editor again, and Mono shows it over the grid
+            ' when the grid is shown for a later group: it is closed before either branch below
+            ' can hide the grid.
+            DgBB.EndEdit(CurrentColumn(DgBB), DgBB.CurrentRowIndex, False)
         End If
         If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then
             DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
@@ -336,11 +340,9 @@ Public Class frmBook
             DgP.Item(DgP.CurrentRowIndex, 0) = False
             DgP.CurrentCell = New DataGridCell(DgP.CurrentRowIndex, 1)
             Call RefreshRow(DgP.CurrentRowIndex)
+            ' Likewise for the editor that the current cell opened.
+            DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
         End If
-        ' Setting the current cells above opens the cell editors again, and Mono shows them over the
-        ' grids when they are shown for a later group: they are closed before either branch hides them.
-        If Me.DgBB.Visible AndAlso Me.DgBB.CurrentRowIndex <> -1 Then DgBB.EndEdit(CurrentColumn(DgBB), DgBB.CurrentRowIndex, False)
-        If Me.DgP.Visible AndAlso Me.DgP.CurrentRowIndex <> -1 Then DgP.EndEdit(CurrentColumn(DgP), DgP.CurrentRowIndex, False)
         If Mid(selNode.Tag, 1, 1) = "T" Then
             If Me.DgBB.Visible = True Then
             Else
