@@ -315,16 +315,14 @@ Public Class BookTests
                    Dim main As frmMain = UI.NewMain()
                    Dim book As frmBook = Browse(main, 1, 0, 0, 0, 0, 0)
                    UI.Click(book.DgBB, 1, 6)
-                   Dim node As Drawing.Rectangle = book.TreeBB.Nodes(2).Bounds
-                   UI.ClickAt(book.TreeBB, node.X + 5, node.Y + 5)
+                   ClickNode(book.TreeBB.Nodes(2))
                    DoubleClick(book.ListBB, 2)
                    Assert.Equal("Котельная", book.TreeBB.SelectedNode.Text)
                    Assert.Empty(StaleEditors(book.DgBB))
                    ' The lower grid's editor likewise, from a part 1 group to an analogue.
                    Browse(main, 0, 1, 0, 0, 0, 1)
                    UI.Click(book.DgP, 1, 1)
-                   node = book.TreeBB.Nodes(2).Bounds
-                   UI.ClickAt(book.TreeBB, node.X + 5, node.Y + 5)
+                   ClickNode(book.TreeBB.Nodes(2))
                    DoubleClick(book.ListBB, 0)
                    Assert.Equal("Жилой дом 5 этажей", book.TreeBB.SelectedNode.Text)
                    Assert.Empty(StaleEditors(book.DgP))
