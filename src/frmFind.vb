@@ -4,7 +4,7 @@ Public Class frmFind
     Inherits System.Windows.Forms.Form
  
     Private Sub BtnEsc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEsc.Click
-        Me.Dispose(True)
+        Me.Close()
     End Sub
 
     Private Sub frmFind_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -34,8 +34,6 @@ Public Class frmFind
         Dim nn As Short
         Dim nt As Short
         Dim n As Short
-
-        frmBBF = New frmBBFin '-----------------------------------------------------------24.06.10
 
         If rbShifr.Checked = True Then
             If tShifr.Text = "" Then
@@ -101,6 +99,7 @@ Public Class frmFind
             End If
         End If
 
+        frmBBF = New frmBBFin '-----------------------------------------------------------24.06.10
         Me.Cursor = Cursors.WaitCursor
         frmBB.Hide()
         frmBBF.Show()

@@ -401,6 +401,51 @@ Public Class BookTests
                    Assert.True(book.Visible)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CancelInTheSearchDialogReturnsToTheBookAndTheEstimate()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   Estimates.Open(main, est)
+                   Dim book As frmBook = Browse(main)
+                   Dim cancel As Action(Of Form) = Sub(f) CType(f, frmFind).BtnEsc.PerformClick()
+                   UI.Answer(cancel)
+                   UI.Press(book.TBarBB, book.BtnFindBB)
+                   ' Again in the dialog that comes back after a results window is closed.
+                   UI.Answer(Sub(f)
+                                 CType(f, frmFind).tNaim1.Text = "грунт"
+                                 CType(f, frmFind).BtnOk.PerformClick()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnFindBB)
+                   UI.Answer(cancel)
+                   modPublicVar.frmBBF.Close()
+                   Assert.True(book.Visible And book.Enabled And main.Enabled)
+                   main.TNaimLsm.Focus()
+                   UI.Type(main.TNaimLsm, "Смета 2")
+                   UI.Click(main.tBar, main.BtnSave)
+                   Assert.Equal("Смета 2", est.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RefusedSearchLeavesNoResultsWindowForInformationAndTheToolbar()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main, 2, 0)
+                   Search(book, "12")
+                   Dim figures As String = Nothing
+                   UI.Answer(Sub(f)
+                                 figures = CType(f, frmInfo).TM.Text
+                                 f.Close()
+                             End Sub)
+                   UI.Press(book.TBarBB, book.BtnInfo)
+                   Assert.Equal("Общая площадь, м2: 4000", figures)
+                   UI.Press(main.tBar, main.BtnBook)
+                   Assert.True(book.Visible)
+                   Assert.Empty(Application.OpenForms.OfType(Of frmBBFin)())
+               End Sub)
+    End Sub
     ''' <summary>A double click on a list's item: the item is selected, then the list's DoubleClick.</summary>
     Private Sub DoubleClick(ByVal list As ListView, ByVal item As Integer)
         list.Items(item).Selected = True
