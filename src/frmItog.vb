@@ -212,6 +212,8 @@ Public Class frmItog
             ' and the form shows the "no data" message.
             ' The list's codes are read as text, and Mono's combo box matches by Equals.
             Vrem.SelectedValue = CStr(dvVr(0).Item("k"))
+            ' Mono raises no SelectedValueChanged for the binding, nor for the list's first item.
+            Vrem_SelectedValueChanged(Vrem, EventArgs.Empty)
             Vrem.Visible = True
             If frmM.Vid.SelectedValue = 2 Then
                 Vrem.Enabled = False

@@ -232,6 +232,28 @@ Public Class EstimatePanelTests
     End Sub
 
     <Fact>
+    Public Sub TotalsWindowOpenedAgainShowsTheFirstItemsBuildingsAndTotal()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка", 10, 500, 200)
+                   UI.Answer(Sub(f)
+                                 CType(f, frmItog).Vrem.SelectedIndex = 0
+                                 CType(f, frmItog).BtnOk.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Dim shown As String() = Nothing
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 shown = {itog.Vrem.Text, itog.ProcVr.Text, itog.SumVR.Text, itog.TItVr.Text, itog.TIt.Text}
+                                 itog.BtnOk.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal({"Жилые и общественные здания", "1,8", "126", "7126", "7126"}, shown)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TotalsWindowAddsTemporaryBuildingsAndVatIntoTheCharges()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
