@@ -21,6 +21,16 @@ Public Class CustDataGrid
     End Property
 
     ''' <summary>
+    ''' A refused cell value opens its message while the grid handles the mouse press, and the
+    ''' message takes the button's release: the grid lets go of the mouse once the button is up,
+    ''' or its capture would take the next click anywhere.
+    ''' </summary>
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
+        If Control.MouseButtons = MouseButtons.None Then Me.Capture = False
+    End Sub
+
+    ''' <summary>
     ''' Hands a Delete keystroke to the grid, as the key does while the grid has focus (SendKeys
     ''' reaches no window on Mono without a window manager).
     ''' </summary>

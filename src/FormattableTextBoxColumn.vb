@@ -97,7 +97,9 @@ Public Class FormattableTextBoxColumn : Inherits DataGridTextBoxColumn
     ''' <summary>
     ''' Mono's grid commits a cell before its editor's Validating runs: the editor is validated
     ''' first here, so that a check on it corrects or refuses the typed text. A refused text is
-    ''' not committed, and the editor takes the cell's value back.
+    ''' not committed, and the editor takes the cell's value back. A hidden editor holds no edit
+    ''' of the cell: Mono's grid also commits a cell that it has not opened, from the text that the
+    ''' editor kept of the last cell it edited.
     ''' </summary>
     Protected Overrides Function Commit(ByVal dataSource As CurrencyManager, ByVal rowNum As Integer) As Boolean
         If Me.TextBox.Visible Then
@@ -108,6 +110,8 @@ Public Class FormattableTextBoxColumn : Inherits DataGridTextBoxColumn
                 Abort(rowNum)
                 Return False
             End If
+        Else
+            Return True
         End If
         Return MyBase.Commit(dataSource, rowNum)
     End Function

@@ -101,4 +101,41 @@ Public Class ServiceTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ClickAfterARefusedValueKeepsTheClickedRowsOwnName()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim shown As String = Nothing
+                   Dim held As Boolean
+                   UI.Answer(Sub(f)
+                                 Dim spr As frmSpr = CType(f, frmSpr)
+                                 Dim percent As TextBox = CType(spr.dg.TableStyles("SprRezerv").GridColumnStyles("RezervPr"), DataGridTextBoxColumn).TextBox
+                                 Dim name As TextBox = CType(spr.dg.TableStyles("SprRezerv").GridColumnStyles("NaimRezerv"), DataGridTextBoxColumn).TextBox
+                                 UI.Click(spr.dg, 3, 1)
+                                 UI.Type(name, "Страхование")
+                                 ' The key's character goes to the box that had the key, as Mono's message loop hands it on.
+                                 UI.Key(name, Keys.Tab)
+                                 UI.Type(name, vbTab)
+                                 UI.Type(percent, "0,8")
+                                 UI.Key(percent, Keys.Enter)
+                                 UI.Click(spr.dg, 1, 2)
+                                 UI.Type(percent, "ноль")
+                                 UI.PressOn(spr.dg, 2, 1)
+                                 shown = name.Text
+                                 held = spr.dg.Capture
+                                 spr.BtnOk.Focus()
+                                 spr.BtnOk.PerformClick()
+                             End Sub)
+                   main.MenuRezerv.PerformClick()
+                   Assert.Equal(1, UI.Messages.Count)
+                   Assert.Equal("НДС", shown)
+                   ' The message took the button's release: the grid holds the mouse no longer.
+                   Assert.False(held)
+                   Dim ds As New DataSet
+                   ds.ReadXmlSchema("Est/dsSpr.xsd")
+                   ds.ReadXml("Est/SprRezerv.x")
+                   Assert.Equal({"Непредвиденные работы и затраты 2", "Зимнее удорожание 1,5", "НДС 18", "Страхование 0,8"}, ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NaimRezerv") & " " & r("RezervPr")).ToArray())
+               End Sub)
+    End Sub
+
 End Class

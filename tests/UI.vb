@@ -94,6 +94,16 @@ Public Module UI
         ClickAt(grid, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
     End Sub
 
+    ''' <summary>A mouse press in the middle of a grid's cell through the grid's window procedure,
+    ''' whose release goes elsewhere, as to a message that the press opens.</summary>
+    Public Sub PressOn(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
+        Application.DoEvents()
+        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
+        Dim at As New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+        Cursor.Position = grid.PointToScreen(at)
+        Send(grid, &H201, 1, at.Y << 16 Or at.X)
+    End Sub
+
     ''' <summary>A mouse click at a point of the control, with the pointer moved there.</summary>
     Public Sub ClickAt(ByVal target As Control, ByVal x As Integer, ByVal y As Integer)
         Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
