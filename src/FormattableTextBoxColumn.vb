@@ -102,16 +102,13 @@ Public Class FormattableTextBoxColumn : Inherits DataGridTextBoxColumn
     ''' editor kept of the last cell it edited.
     ''' </summary>
     Protected Overrides Function Commit(ByVal dataSource As CurrencyManager, ByVal rowNum As Integer) As Boolean
-        If Me.TextBox.Visible Then
-            Dim check As New System.ComponentModel.CancelEventArgs
-            RaiseValidating.Invoke(Me.TextBox, New Object() {check})
-            If check.Cancel Then
-                Me.TextBox.Text = Me.GetColumnValueAtRow(dataSource, rowNum).ToString
-                Abort(rowNum)
-                Return False
-            End If
-        Else
-            Return True
+        If Not Me.TextBox.Visible Then Return True
+        Dim check As New System.ComponentModel.CancelEventArgs
+        RaiseValidating.Invoke(Me.TextBox, New Object() {check})
+        If check.Cancel Then
+            Me.TextBox.Text = Me.GetColumnValueAtRow(dataSource, rowNum).ToString
+            Abort(rowNum)
+            Return False
         End If
         Return MyBase.Commit(dataSource, rowNum)
     End Function

@@ -89,20 +89,24 @@ Public Module UI
 
     ''' <summary>A mouse click in the middle of a grid's cell.</summary>
     Public Sub Click(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
-        Application.DoEvents()
-        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
-        ClickAt(grid, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+        Dim at As Drawing.Point = Middle(grid, row, column)
+        ClickAt(grid, at.X, at.Y)
     End Sub
 
     ''' <summary>A mouse press in the middle of a grid's cell through the grid's window procedure,
     ''' whose release goes elsewhere, as to a message that the press opens.</summary>
     Public Sub PressOn(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
-        Application.DoEvents()
-        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
-        Dim at As New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+        Dim at As Drawing.Point = Middle(grid, row, column)
         Cursor.Position = grid.PointToScreen(at)
         Send(grid, &H201, 1, at.Y << 16 Or at.X)
     End Sub
+
+    ' The middle of a grid's cell, once the grid has drawn its pending changes.
+    Private Function Middle(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer) As Drawing.Point
+        Application.DoEvents()
+        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
+        Return New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+    End Function
 
     ''' <summary>A mouse click at a point of the control, with the pointer moved there.</summary>
     Public Sub ClickAt(ByVal target As Control, ByVal x As Integer, ByVal y As Integer)
