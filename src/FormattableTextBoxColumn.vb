@@ -99,9 +99,11 @@ Public Class FormattableTextBoxColumn : Inherits DataGridTextBoxColumn
     ''' first here, so that a check on it corrects or refuses the typed text. A refused text is
     ''' not committed, and the editor takes the cell's value back. A hidden editor holds no edit
     ''' of the cell: Mono's grid also commits a cell that it has not opened, from the text that the
-    ''' editor kept of the last cell it edited.
+    ''' editor kept of the last cell it edited. The editor of a hidden grid, as of a closed panel, is
+    ''' hidden here: Mono's grid cannot hide it then, and it would come back with the grid.
     ''' </summary>
     Protected Overrides Function Commit(ByVal dataSource As CurrencyManager, ByVal rowNum As Integer) As Boolean
+        If Not Me.DataGridTableStyle.DataGrid.Visible Then Me.TextBox.Visible = False
         If Not Me.TextBox.Visible Then Return True
         Dim check As New System.ComponentModel.CancelEventArgs
         RaiseValidating.Invoke(Me.TextBox, New Object() {check})

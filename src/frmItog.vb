@@ -25,8 +25,9 @@ Public Class frmItog
         col = New DataGridTextBoxColumn
         col.MappingName = "kk"
         ' Width 0 hides the kk column but keeps it in the style. FormatGridRow depends on this
-        ' column order.
+        ' column order. Both kk columns are read-only, as Home in a cell moves to them.
         col.Width = 0
+        col.ReadOnly = True
         tbs.GridColumnStyles.Add(col)
         col = New FormattableTextBoxColumn
         col.MappingName = "kn"
@@ -73,6 +74,7 @@ Public Class frmItog
         col = New DataGridTextBoxColumn
         col.MappingName = "kk"
         col.Width = 0
+        col.ReadOnly = True
         tbs.GridColumnStyles.Add(col)
         FCol = New FormattableTextBoxColumn
         FCol.MappingName = "kn"

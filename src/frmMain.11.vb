@@ -379,6 +379,8 @@ Partial Public Class frmMain
             St1.DataBindings.Add(New Binding("Text", mdvOsm, "s1"))
             St2.DataBindings.Add(New Binding("Text", mdvOsm, "s2"))
             St3.DataBindings.Add(New Binding("Text", mdvOsm, "s3"))
+            ' Mono's binding leaves the box as it was while the estimate has no lines.
+            TNamer.Clear()
             TNamer.DataBindings.Add(New Binding("Text", mdvOsm, "n"))
             TNamer.Visible = True
             mdvR = New DataView(mdsSm.Tables("rr"))

@@ -34,8 +34,9 @@ Public Class frmSpr
         Dim ColoumntextboxNomerR As New System.Windows.Forms.DataGridTextBoxColumn
         ColoumntextboxNomerR.MappingName = "NomerR"
         ' Width 0 hides the key column, but it must stay the first column added: other code
-        ' addresses it as dg(row, 0).
+        ' addresses it as dg(row, 0). It is read-only, as Home in a cell moves to it.
         ColoumntextboxNomerR.Width = 0
+        ColoumntextboxNomerR.ReadOnly = True
         tablestyle1.GridColumnStyles.Add(ColoumntextboxNomerR)
 
         Dim ColoumntextboxNamR As New FormattableTextBoxColumn
@@ -58,6 +59,7 @@ Public Class frmSpr
         Dim ColoumntextboxNomerVr As New System.Windows.Forms.DataGridTextBoxColumn
         ColoumntextboxNomerVr.MappingName = "NomerVr"
         ColoumntextboxNomerVr.Width = 0
+        ColoumntextboxNomerVr.ReadOnly = True
         tablestyle2.GridColumnStyles.Add(ColoumntextboxNomerVr)
 
         Dim ColoumntextboxNamVr As New FormattableTextBoxColumn
@@ -92,6 +94,7 @@ Public Class frmSpr
         Dim ColoumntextboxNomerRezerv As New System.Windows.Forms.DataGridTextBoxColumn
         ColoumntextboxNomerRezerv.MappingName = "NomerRezerv"
         ColoumntextboxNomerRezerv.Width = 0
+        ColoumntextboxNomerRezerv.ReadOnly = True
         tablestyle3.GridColumnStyles.Add(ColoumntextboxNomerRezerv)
 
         Dim ColoumntextboxNamRezerv As New FormattableTextBoxColumn
@@ -150,6 +153,7 @@ Public Class frmSpr
         Dim ColoumntextboxKod As New System.Windows.Forms.DataGridTextBoxColumn
         ColoumntextboxKod.MappingName = "Kod"
         ColoumntextboxKod.Width = 0
+        ColoumntextboxKod.ReadOnly = True
         tablestyle5.GridColumnStyles.Add(ColoumntextboxKod)
 
         Dim ColoumntextboxNaimDop As New FormattableTextBoxColumn

@@ -480,4 +480,53 @@ Public Class EstimatePanelTests
                    Assert.NotEqual(first, Shot(main.DgLsm))
                End Sub)
     End Sub
+    <Fact>
+    Public Sub SecondEstimateShowsNoCellEditorOrNameOfTheFirst()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim first As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета А")
+                   Dim second As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета Б")
+                   Estimates.Open(main, first)
+                   TypeCells(main, 0, "Первая строка")
+                   TypeCells(main, 1, "Вторая строка")
+                   UI.Click(main.DgLsm, 0, 3)
+                   UI.Press(main.tBar, main.BtnSave)
+                   UI.Press(main.tBar, main.BtnClose)
+                   ' The click on the tree takes the focus from the closed panel's grid.
+                   UI.ClickOn(main.TreeDB, second.Bounds.X + 5, second.Bounds.Y + 5)
+                   UI.Click(main.tBar, main.BtnOpen)
+                   Application.DoEvents()
+                   Assert.Equal("Смета Б", main.TNaimLsm.Text)
+                   Assert.Empty(main.DgLsm.Controls.OfType(Of TextBox)().Where(Function(b) b.Visible AndAlso b.Text <> ""))
+                   Assert.Equal("", main.TNamer.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HomeAndADigitInTheTotalsWindowMoveNoLineToAnotherGrid()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 UI.Answer(Sub(a)
+                                               Dim add As frmAddKf = CType(a, frmAddKf)
+                                               For i As Integer = 0 To 1
+                                                   add.ChLB.SelectedIndex = i
+                                                   add.ChLB.SetItemChecked(i, True)
+                                               Next
+                                               add.BtnOkAdd.PerformClick()
+                                           End Sub)
+                                 itog.MAdd.PerformClick()
+                                 UI.Click(itog.dgPr, 1, 1)
+                                 UI.Key(itog.ActiveControl, Keys.Home)
+                                 UI.Type(itog.ActiveControl, "2")
+                                 UI.Click(itog.dgPr, 0, 1)
+                                 itog.BtnOk.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal(2, main.mdsSm.Tables("dn").Select("kk=1").Length)
+               End Sub)
+    End Sub
 End Class

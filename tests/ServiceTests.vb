@@ -138,4 +138,29 @@ Public Class ServiceTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub HomeAndADigitInAListChangeNoRowsHiddenCode()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim ds As New DataSet
+                   ds.ReadXmlSchema("Est/dsSpr.xsd")
+                   ds.ReadXml("Est/SprRezerv.x")
+                   Dim codes As Object() = ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NomerRezerv")).ToArray()
+                   UI.Answer(Sub(f)
+                                 Dim spr As frmSpr = CType(f, frmSpr)
+                                 UI.Click(spr.dg, 1, 2)
+                                 UI.Key(spr.ActiveControl, Keys.Home)
+                                 UI.Type(spr.ActiveControl, "4")
+                                 UI.Click(spr.dg, 2, 1)
+                                 spr.BtnOk.Focus()
+                                 spr.BtnOk.PerformClick()
+                             End Sub)
+                   main.MenuRezerv.PerformClick()
+                   ds = New DataSet
+                   ds.ReadXmlSchema("Est/dsSpr.xsd")
+                   ds.ReadXml("Est/SprRezerv.x")
+                   Assert.Equal(codes, ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NomerRezerv")).ToArray())
+               End Sub)
+    End Sub
+
 End Class

@@ -108,6 +108,14 @@ Public Module UI
         Return New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
     End Function
 
+    ''' <summary>A mouse click at a point of the control through its window procedure, where Mono
+    ''' also gives the control the focus.</summary>
+    Public Sub ClickOn(ByVal target As Control, ByVal x As Integer, ByVal y As Integer)
+        Cursor.Position = target.PointToScreen(New Drawing.Point(x, y))
+        Send(target, &H201, 1, y << 16 Or x)
+        Send(target, &H202, 0, y << 16 Or x)
+    End Sub
+
     ''' <summary>A mouse click at a point of the control, with the pointer moved there.</summary>
     Public Sub ClickAt(ByVal target As Control, ByVal x As Integer, ByVal y As Integer)
         Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
