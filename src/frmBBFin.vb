@@ -21,7 +21,7 @@ Public Class frmBBFin
         If frmFindBB.rbShifr.Checked Then
             strSQL = "Select z.part,z.shifr,z.n_shifr,z.nomer,z.n_nomer,z.otdel,z.n_otdel,z.razdel,z.n_razdel,z.n_tab,z.naim " + _
                 "FROM structura z " + _
-                "WHERE " + uFind + " " + _
+                "WHERE " + uFind + " AND z.part<>3 " + _
                 "GROUP BY z.part,z.shifr,z.n_shifr,z.nomer,z.n_nomer,z.otdel,z.n_otdel,z.razdel,z.n_razdel,z.n_tab,z.naim"
         ElseIf frmFindBB.usl.SelectedIndex = 0 Then
             strSQL = "SELECT z.part,z.shifr,z.n_shifr,z.nomer,z.n_nomer,z.otdel,z.n_otdel,z.razdel,z.n_razdel,z.n_tab,z.naim " + _

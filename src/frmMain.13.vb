@@ -172,6 +172,13 @@ Partial Public Class frmMain
             ' Section totals are refreshed after every cost or quantity change.
             LsmItog(Razdel.SelectedValue)
         End If
+        ' Mono's binding reads a line's name only when the line becomes current: the line box shows a
+        ' name changed in the grid here, or it would write its old text back when it is validated.
+        If e.Column.ColumnName = "n" Then
+            For Each b As Binding In TNamer.DataBindings
+                b.ReadValue()
+            Next
+        End If
     End Sub
 
     Private Sub Row_Deleted(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)

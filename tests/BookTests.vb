@@ -255,6 +255,17 @@ Public Class BookTests
     End Sub
 
     <Fact>
+    Public Sub CodeSearchOfPartThreeFindsNoLineOfAnotherPart()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.Open(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета"))
+                   Dim found As frmBBFin = Search(Browse(main), "3.01")
+                   Assert.Empty(found.TreeBBF.Nodes)
+                   Assert.EndsWith("(Поиск не дал результатов.)", found.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SearchWindowsGridsFollowClicks()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()

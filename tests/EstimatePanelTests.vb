@@ -529,4 +529,24 @@ Public Class EstimatePanelTests
                    Assert.Equal(2, main.mdsSm.Tables("dn").Select("kk=1").Length)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ClosingTheProgramKeepsTheNamesTypedInTheGrid()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = OpenNew(main)
+                   TypeCells(main, 0, "Кладка", "м2", "100")
+                   UI.Answer(DialogResult.No)
+                   main.Close()
+                   Assert.Equal("Кладка", main.DgLsm(0, 3))
+                   ' A line renamed in the grid is saved with its new name.
+                   TypeCells(main, 0, "Газон")
+                   UI.Answer(DialogResult.Yes)
+                   UI.Answer(DialogResult.Yes)
+                   main.Close()
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/" & Mid(CStr(est.Tag), 2) & ".0")
+                   Assert.Equal({"Газон"}, ds.Tables("sm").Rows.Cast(Of DataRow).Where(Function(r) CStr(r("nom")) <> "0").Select(Function(r) CStr(r("n"))).ToArray())
+               End Sub)
+    End Sub
 End Class
