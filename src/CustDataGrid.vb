@@ -3,6 +3,7 @@ Public Class CustDataGrid
 
     Private Const WM_KEYDOWN As Integer = &H100
     Private Const WM_HSCROLL As Integer = &H114
+    Private Const WM_CHAR As Integer = &H102
 
     ''' <summary>
     ''' The current row as the code uses it: -1 while the list is empty, where Mono's grid says 0,
@@ -29,6 +30,39 @@ Public Class CustDataGrid
         MyBase.OnMouseDown(e)
         If Control.MouseButtons = MouseButtons.None Then Me.Capture = False
     End Sub
+
+    ' Mono's grid keeps the state of its new row in private fields: the row is dropped when it is
+    ' left with nothing typed into it, but a move to another cell of the row (Home, Tab, a click)
+    ' makes it an ordinary row, which is kept.
+    Private Shared ReadOnly InNewRow As Reflection.FieldInfo = GetType(DataGrid).GetField("cursor_in_add_row", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    Private Shared ReadOnly KeepNewRow As Reflection.FieldInfo = GetType(DataGrid).GetField("commit_row_changes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    Private Shared ReadOnly NewRowTyped As Reflection.FieldInfo = GetType(DataGrid).GetField("add_row_changed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    Private newRow As Integer = -1
+
+    ''' <summary>
+    ''' After a move within the new row the grid takes it for its new row again, kept only if
+    ''' something was typed into it.
+    ''' </summary>
+    Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
+        If Not InNewRow Is Nothing Then
+            Dim drv As DataRowView = TryCast(Me.BindingContext(Me.DataSource, Me.DataMember).Current, DataRowView)
+            If CurrentCell.RowNumber = newRow AndAlso Not InNewRow.GetValue(Me) AndAlso Not drv Is Nothing AndAlso drv.IsNew Then
+                InNewRow.SetValue(Me, True)
+                KeepNewRow.SetValue(Me, NewRowTyped.GetValue(Me))
+            End If
+            newRow = If(InNewRow.GetValue(Me), CurrentCell.RowNumber, -1)
+        End If
+        MyBase.OnCurrentCellChanged(e)
+    End Sub
+
+    ''' <summary>
+    ''' The character of a Tab, which Mono hands to the editor of the cell that the key moved to,
+    ''' is not typed into that editor: it would make an untouched new row a typed one.
+    ''' </summary>
+    Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
+        If m.Msg = WM_CHAR AndAlso m.WParam.ToInt32() = Keys.Tab Then Return True
+        Return MyBase.ProcessKeyPreview(m)
+    End Function
 
     ''' <summary>
     ''' Hands a Delete keystroke to the grid, as the key does while the grid has focus (SendKeys

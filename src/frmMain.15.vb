@@ -117,8 +117,10 @@ Partial Public Class frmMain
 
         cs = New DataGridTextBoxColumn
         cs.MappingName = "nomer"
-        ' Zero width keeps "nomer" bound to the grid but invisible.
+        ' Zero width keeps "nomer" bound to the grid but invisible; it is read-only, as End in a
+        ' cell moves to it.
         cs.Width = 0
+        cs.ReadOnly = True
         DataGridTableStyle1.GridColumnStyles.Add(cs)
 
         DataGridTableStyle1.BackColor = Color.OldLace
@@ -143,7 +145,9 @@ Partial Public Class frmMain
 
         cs = New DataGridTextBoxColumn
         cs.MappingName = "m"
+        ' The line's kind is set by the code alone; read-only, as Home in a cell moves to it.
         cs.Width = 1
+        cs.ReadOnly = True
         DataGridTableStyle1.GridColumnStyles.Add(cs)
 
         cs = New FormattableTextBoxColumn

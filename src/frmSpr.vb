@@ -298,6 +298,9 @@ Public Class frmSpr
 
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim tb As TextBox = CType(sender, TextBox)
+        ' An editor with nothing typed into it holds the cell's value or its NullText, such as the
+        ' "1.0" of a new coefficient, which the comma below would make a typed value.
+        If CType(tb, DataGridTextBox).IsInEditOrNavigateMode Then Exit Sub
 
         ' A point is turned into a comma so that either separator passes IsNumeric under a
         ' comma-decimal culture. Empty text fails the check and keeps focus in the cell.

@@ -549,4 +549,21 @@ Public Class EstimatePanelTests
                    Assert.Equal({"Газон"}, ds.Tables("sm").Rows.Cast(Of DataRow).Where(Function(r) CStr(r("nom")) <> "0").Select(Function(r) CStr(r("n"))).ToArray())
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub HomeAndDigitsInTheNewLineChangeNoLinesKind()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = OpenNew(main)
+                   TypeCells(main, 0, "Кладка", "м2", "10")
+                   UI.Click(main.DgLsm, 1, 5)
+                   UI.Key(main.ActiveControl, Keys.Home)
+                   UI.Type(main.ActiveControl, "12")
+                   UI.Key(main.ActiveControl, Keys.Enter)
+                   UI.Click(main.tBar, main.BtnSave)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/" & Mid(CStr(est.Tag), 2) & ".0")
+                   Assert.Equal({"Кладка 0"}, ds.Tables("sm").Rows.Cast(Of DataRow).Where(Function(r) CStr(r("nom")) <> "0").Select(Function(r) r("n") & " " & r("m")).ToArray())
+               End Sub)
+    End Sub
 End Class

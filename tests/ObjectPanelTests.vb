@@ -93,4 +93,25 @@ Public Class ObjectPanelTests
                    Assert.Equal({"Сохранить изменения в объекте?"}, UI.Messages)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub EndAndADigitInTheNumberCellKeepTheEstimateAttached()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim obj As TreeNode = Estimates.ObjectWithTwoEstimates(main)
+                   Dim files As String() = Directory.GetFiles("Est/Мои сметы")
+                   UI.Click(main.DgSmeta, 0, 0)
+                   UI.Key(main.ActiveControl, Keys.End)
+                   UI.Type(main.ActiveControl, "7")
+                   UI.Click(main.DgSmeta, 0, 2)
+                   ' The toolbar takes the focus and the grid ends the row's edit; the harness loses
+                   ' that click, so the save is pressed after it.
+                   UI.Click(main.tBar, main.BtnSave)
+                   UI.Press(main.tBar, main.BtnSave)
+                   Assert.Equal(files, Directory.GetFiles("Est/Мои сметы"))
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Мои сметы/" & Mid(obj.Tag, 2) & ".O")
+                   Assert.Equal({"1", "2"}, ds.Tables("OsmStroki").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Nomer"))).ToArray())
+               End Sub)
+    End Sub
 End Class

@@ -163,4 +163,45 @@ Public Class ServiceTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub NewRowOfAListLeftWithNothingTypedIsNotSaved()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim before As String = File.ReadAllText("Est/SprKoef.x")
+                   ' Tab moves from the new month to its coefficient, which shows "1.0" until something
+                   ' is typed; the key's character goes to that cell's editor, as Mono hands it on.
+                   UI.Answer(Sub(f)
+                                 Dim spr As frmSpr = CType(f, frmSpr)
+                                 Dim rows As Integer = CType(spr.dg.DataSource, DataView).Count
+                                 UI.Click(spr.dg, rows, 0)
+                                 UI.Key(spr.ActiveControl, Keys.Tab)
+                                 UI.Type(spr.ActiveControl, vbTab)
+                                 UI.Click(spr.dg, 0, 1)
+                                 spr.BtnOk.Focus()
+                                 spr.BtnOk.PerformClick()
+                             End Sub)
+                   main.MenuKoef.PerformClick()
+                   Assert.Equal(before, File.ReadAllText("Est/SprKoef.x"))
+                   ' Home moves within the new row; a new row typed into after such a move is saved
+                   ' with the next code.
+                   UI.Answer(Sub(f)
+                                 Dim spr As frmSpr = CType(f, frmSpr)
+                                 UI.Click(spr.dg, 3, 2)
+                                 UI.Key(spr.ActiveControl, Keys.Home)
+                                 UI.Click(spr.dg, 1, 1)
+                                 UI.Click(spr.dg, 3, 2)
+                                 UI.Click(spr.dg, 3, 1)
+                                 UI.Type(spr.ActiveControl, "Страхование")
+                                 UI.Click(spr.dg, 0, 1)
+                                 spr.BtnOk.Focus()
+                                 spr.BtnOk.PerformClick()
+                             End Sub)
+                   main.MenuRezerv.PerformClick()
+                   Dim ds As New DataSet
+                   ds.ReadXmlSchema("Est/dsSpr.xsd")
+                   ds.ReadXml("Est/SprRezerv.x")
+                   Assert.Equal({"1 Непредвиденные работы и затраты", "2 Зимнее удорожание", "4 НДС", "6 Страхование"}, ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NomerRezerv") & " " & r("NaimRezerv")).ToArray())
+               End Sub)
+    End Sub
+
 End Class
