@@ -182,8 +182,8 @@ Public Class ServiceTests
                              End Sub)
                    main.MenuKoef.PerformClick()
                    Assert.Equal(before, File.ReadAllText("Est/SprKoef.x"))
-                   ' Home moves within the new row; a new row typed into after such a move is saved
-                   ' with the next code.
+                   ' Home moves within the new row, which is dropped when left; a new row typed into
+                   ' after a click on another of its cells is saved with the next code.
                    UI.Answer(Sub(f)
                                  Dim spr As frmSpr = CType(f, frmSpr)
                                  UI.Click(spr.dg, 3, 2)
