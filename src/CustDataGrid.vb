@@ -45,8 +45,7 @@ Public Class CustDataGrid
     ''' </summary>
     Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
         If Not InNewRow Is Nothing Then
-            Dim drv As DataRowView = TryCast(Me.BindingContext(Me.DataSource, Me.DataMember).Current, DataRowView)
-            If CurrentCell.RowNumber = newRow AndAlso Not InNewRow.GetValue(Me) AndAlso Not drv Is Nothing AndAlso drv.IsNew Then
+            If CurrentCell.RowNumber = newRow AndAlso Not InNewRow.GetValue(Me) AndAlso TypeOf ListManager.Current Is DataRowView AndAlso CType(ListManager.Current, DataRowView).IsNew Then
                 InNewRow.SetValue(Me, True)
                 KeepNewRow.SetValue(Me, NewRowTyped.GetValue(Me))
             End If
