@@ -1,4 +1,12 @@
 Public Class ServiceTests
+    ''' <summary>The service lists' data set as the file of the list named holds it.</summary>
+    Private Function SavedList(ByVal name As String) As DataSet
+        Dim ds As New DataSet
+        ds.ReadXmlSchema("Est/dsSpr.xsd")
+        ds.ReadXml("Est/" & name & ".x")
+        Return ds
+    End Function
+
     <Fact>
     Public Sub AboutShowsTheProgramsRegion()
         UI.Run(Sub()
@@ -26,9 +34,7 @@ Public Class ServiceTests
                                  spr.Close()
                              End Sub)
                    main.MenuRazd.PerformClick()
-                   Dim ds As New DataSet
-                   ds.ReadXmlSchema("Est/dsSpr.xsd")
-                   ds.ReadXml("Est/SprRazdel.x")
+                   Dim ds As DataSet = SavedList("SprRazdel")
                    Dim added As DataRow = ds.Tables("SprRazdel").Rows.Cast(Of DataRow).Last()
                    Assert.Equal({CObj(6), "Кровельные работы"}, added.ItemArray)
                    Assert.Equal(6, ds.Tables(5).Rows(0)("i"))
@@ -71,9 +77,7 @@ Public Class ServiceTests
                              End Sub)
                    main.MenuVrem.PerformClick()
                    Assert.Equal({"Значение неверно." & vbCrLf & "Допускается использование символов '0123456789,'"}, UI.Messages.ToArray())
-                   Dim ds As New DataSet
-                   ds.ReadXmlSchema("Est/dsSpr.xsd")
-                   ds.ReadXml("Est/SprVrem.x")
+                   Dim ds As DataSet = SavedList("SprVrem")
                    Assert.Equal(2.5, CDbl(ds.Tables("SprVrem").Rows(0)("VremPr")))
                End Sub)
     End Sub
@@ -94,9 +98,7 @@ Public Class ServiceTests
                                  spr.BtnOk.PerformClick()
                              End Sub)
                    main.MenuDop.PerformClick()
-                   Dim ds As New DataSet
-                   ds.ReadXmlSchema("Est/dsSpr.xsd")
-                   ds.ReadXml("Est/SprDop.x")
+                   Dim ds As DataSet = SavedList("SprDop")
                    Assert.Equal({"Проектные и изыскательские работы", "Технический надзор"}, ds.Tables("SprDop").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("NaimDop"))).ToArray())
                End Sub)
     End Sub
@@ -131,9 +133,7 @@ Public Class ServiceTests
                    Assert.Equal("НДС", shown)
                    ' The message took the button's release: the grid holds the mouse no longer.
                    Assert.False(held)
-                   Dim ds As New DataSet
-                   ds.ReadXmlSchema("Est/dsSpr.xsd")
-                   ds.ReadXml("Est/SprRezerv.x")
+                   Dim ds As DataSet = SavedList("SprRezerv")
                    Assert.Equal({"Непредвиденные работы и затраты 2", "Зимнее удорожание 1,5", "НДС 18", "Страхование 0,8"}, ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NaimRezerv") & " " & r("RezervPr")).ToArray())
                End Sub)
     End Sub
@@ -142,9 +142,7 @@ Public Class ServiceTests
     Public Sub HomeAndADigitInAListChangeNoRowsHiddenCode()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
-                   Dim ds As New DataSet
-                   ds.ReadXmlSchema("Est/dsSpr.xsd")
-                   ds.ReadXml("Est/SprRezerv.x")
+                   Dim ds As DataSet = SavedList("SprRezerv")
                    Dim codes As Object() = ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NomerRezerv")).ToArray()
                    UI.Answer(Sub(f)
                                  Dim spr As frmSpr = CType(f, frmSpr)
@@ -156,9 +154,7 @@ Public Class ServiceTests
                                  spr.BtnOk.PerformClick()
                              End Sub)
                    main.MenuRezerv.PerformClick()
-                   ds = New DataSet
-                   ds.ReadXmlSchema("Est/dsSpr.xsd")
-                   ds.ReadXml("Est/SprRezerv.x")
+                   ds = SavedList("SprRezerv")
                    Assert.Equal(codes, ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NomerRezerv")).ToArray())
                End Sub)
     End Sub
@@ -197,9 +193,7 @@ Public Class ServiceTests
                                  spr.BtnOk.PerformClick()
                              End Sub)
                    main.MenuRezerv.PerformClick()
-                   Dim ds As New DataSet
-                   ds.ReadXmlSchema("Est/dsSpr.xsd")
-                   ds.ReadXml("Est/SprRezerv.x")
+                   Dim ds As DataSet = SavedList("SprRezerv")
                    Assert.Equal({"1 Непредвиденные работы и затраты", "2 Зимнее удорожание", "4 НДС", "6 Страхование"}, ds.Tables("SprRezerv").Rows.Cast(Of DataRow).Select(Function(r) r("NomerRezerv") & " " & r("NaimRezerv")).ToArray())
                End Sub)
     End Sub
