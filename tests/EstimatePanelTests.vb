@@ -566,4 +566,53 @@ Public Class EstimatePanelTests
                    Assert.Equal({"Кладка 0"}, ds.Tables("sm").Rows.Cast(Of DataRow).Where(Function(r) CStr(r("nom")) <> "0").Select(Function(r) r("n") & " " & r("m")).ToArray())
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ListRowTypedWithoutAPercentCountsAsZeroInTheTotalsWindow()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   ' A name typed into each list's new row, its % left as the 0,00 shown, then Ok.
+                   For Each item As MenuItem In {main.MenuVrem, main.MenuRezerv}
+                       UI.Answer(Sub(f)
+                                     Dim spr As frmSpr = CType(f, frmSpr)
+                                     UI.Click(spr.dg, CType(spr.dg.DataSource, DataView).Count, 1)
+                                     UI.Type(spr.ActiveControl, "Без процента")
+                                     UI.Click(spr.dg, 0, 1)
+                                     spr.BtnOk.Focus()
+                                     spr.BtnOk.PerformClick()
+                                 End Sub)
+                       item.PerformClick()
+                   Next
+                   Dim est As TreeNode = OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   Dim shown As String() = Nothing
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 itog.Vrem.SelectedIndex = itog.Vrem.FindStringExact("Без процента")
+                                 UI.Answer(Sub(a)
+                                               Dim add As frmAddKf = CType(a, frmAddKf)
+                                               Dim item As Integer = add.ChLB.FindStringExact("Без процента")
+                                               add.ChLB.SelectedIndex = item
+                                               add.ChLB.SetItemChecked(item, True)
+                                               add.BtnOkAdd.PerformClick()
+                                           End Sub)
+                                 itog.BtnDop.PerformClick()
+                                 shown = {itog.ProcVr.Text, itog.SumVR.Text, itog.TIt.Text}
+                                 UI.Handle(itog, "BtnOk_Click")
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal({"0", "0", "300"}, shown)
+                   UI.Press(main.tBar, main.BtnSave)
+                   UI.Press(main.tBar, main.BtnClose)
+                   Estimates.Open(main, est)
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 shown = {itog.Vrem.Text, itog.dgDop(0, 3), itog.TIt.Text}
+                                 itog.BtnOk.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal({"Без процента", "Без процента", "300"}, shown)
+                   Assert.Empty(UI.Messages)
+               End Sub)
+    End Sub
 End Class
