@@ -27,6 +27,17 @@ Public Class EstimatePanelTests
         Next
     End Sub
 
+    ''' <summary>The next charges window is answered with the charge named ticked, then Ok.</summary>
+    Private Sub AnswerTicking(ByVal charge As String)
+        UI.Answer(Sub(f)
+                      Dim add As frmAddKf = CType(f, frmAddKf)
+                      Dim item As Integer = add.ChLB.FindStringExact(charge)
+                      add.ChLB.SelectedIndex = item
+                      add.ChLB.SetItemChecked(item, True)
+                      add.BtnOkAdd.PerformClick()
+                  End Sub)
+    End Sub
+
     <Fact>
     Public Sub OpenShowsTheEstimateAndHidesTheTree()
         UI.Run(Sub()
@@ -267,13 +278,7 @@ Public Class EstimatePanelTests
                                  total = itog.TIt.Text
                                  UI.Handle(itog, "BtnOk_Click")
                              End Sub)
-                   UI.Answer(Sub(f)
-                                 Dim add As frmAddKf = CType(f, frmAddKf)
-                                 Dim vat As Integer = add.ChLB.FindStringExact("НДС")
-                                 add.ChLB.SelectedIndex = vat
-                                 add.ChLB.SetItemChecked(vat, True)
-                                 add.BtnOkAdd.PerformClick()
-                             End Sub)
+                   AnswerTicking("НДС")
                    main.BtnKfSm.PerformClick()
                    ' 300 with 1.8 % for temporary buildings is 305, and 18 % VAT on it 55 more.
                    Assert.Equal("360", total)
@@ -589,13 +594,7 @@ Public Class EstimatePanelTests
                    UI.Answer(Sub(f)
                                  Dim itog As frmItog = CType(f, frmItog)
                                  itog.Vrem.SelectedIndex = itog.Vrem.FindStringExact("Без процента")
-                                 UI.Answer(Sub(a)
-                                               Dim add As frmAddKf = CType(a, frmAddKf)
-                                               Dim item As Integer = add.ChLB.FindStringExact("Без процента")
-                                               add.ChLB.SelectedIndex = item
-                                               add.ChLB.SetItemChecked(item, True)
-                                               add.BtnOkAdd.PerformClick()
-                                           End Sub)
+                                 AnswerTicking("Без процента")
                                  itog.BtnDop.PerformClick()
                                  shown = {itog.ProcVr.Text, itog.SumVR.Text, itog.TIt.Text}
                                  UI.Handle(itog, "BtnOk_Click")
