@@ -10,7 +10,7 @@ Public Class folderBrowser : Inherits FolderNameEditor
         Dim fbd As New FolderBrowser
 
         fbd.Description = "Выберите каталог"
-        fbd.Style = FolderBrowserStyles.BrowseForEverything
+        fbd.Style = FolderBrowserStyles.RestrictToFilesystem
         fbd.StartLocation = FolderBrowserFolder.MyComputer
         If fbd.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Return fbd.DirectoryPath

@@ -8,6 +8,11 @@ Public Class frmChange
     ''' which is written to SS and FS when recalculating.
     ''' </summary>
     Private Ndate As Date = "#01.01.2008#"
+    ''' <summary>
+    ''' The local number under which Paste wrote the import's first file, "" until then: MDo_Click
+    ''' rolls a failed import back under this number.
+    ''' </summary>
+    Private impNomer As String
 
     Public Sub New()
         MyBase.New()
@@ -205,34 +210,37 @@ Public Class frmChange
         tekkatal = fPath & "\Импорт"
         clonekatal = chPath
         Me.Cursor = Cursors.WaitCursor
+        impNomer = ""
         Try
             Paste(clonekatal, tekkatal)
         Catch ex As Exception
             ds.Clear()
             ds.ReadXml(tekkatal & "\info.x")
             rowObj = New DataView(ds.Tables(0))
-            If Mid(RootNode.Tag, 1, 1) = "O" Then
-                rowObj.RowFilter = "Tip=1 and Nomer=" & Mid(RootNode.Tag, 2)
+            If impNomer = "" Then
+                ' Paste failed before it wrote anything, so nothing local is removed.
+            ElseIf Mid(RootNode.Tag, 1, 1) = "O" Then
+                rowObj.RowFilter = "Tip=1 and Nomer=" & impNomer
                 If rowObj.Count > 0 Then rowObj(0).Delete()
-                rowObj.RowFilter = "Tip=2 and Ext=" & Mid(RootNode.Tag, 2)
+                rowObj.RowFilter = "Tip=2 and Ext=" & impNomer
                 While rowObj.Count > 0
                     rowObj(0).Delete()
                 End While
                 ds.AcceptChanges()
                 ds.WriteXml(tekkatal & "\info.x")
-                If IO.File.Exists(tekkatal & "\" & Mid(RootNode.Tag, 2) & ".O") Then IO.File.Delete(tekkatal & "\" & Mid(RootNode.Tag, 2) & ".O")
-                IO.File.Delete(tekkatal & "\" & Mid(RootNode.Tag, 2) & ".O")
+                If IO.File.Exists(tekkatal & "\" & impNomer & ".O") Then IO.File.Delete(tekkatal & "\" & impNomer & ".O")
+                IO.File.Delete(tekkatal & "\" & impNomer & ".O")
                 For Each Unknownnode In RootNode.Nodes
-                    If IO.File.Exists(tekkatal & "\" & Mid(Unknownnode.Tag, 2) & "." & Mid(RootNode.Tag, 2)) Then
-                        IO.File.Delete(tekkatal & "\" & Mid(Unknownnode.Tag, 2) & "." & Mid(RootNode.Tag, 2))
+                    If IO.File.Exists(tekkatal & "\" & Mid(Unknownnode.Tag, 2) & "." & impNomer) Then
+                        IO.File.Delete(tekkatal & "\" & Mid(Unknownnode.Tag, 2) & "." & impNomer)
                     End If
                 Next
             ElseIf Mid(RootNode.Tag, 1, 1) = "L" And Mid(RootNode.Parent.Tag, 1, 1) = "P" Then
-                rowObj.RowFilter = "Tip=0 and Nomer=" & Mid(RootNode.Tag, 2)
+                rowObj.RowFilter = "Tip=0 and Nomer=" & impNomer
                 If rowObj.Count > 0 Then rowObj(0).Delete()
                 ds.AcceptChanges()
                 ds.WriteXml(tekkatal & "\info.x")
-                If IO.File.Exists(tekkatal & "\" & Mid(RootNode.Tag, 2) & ".0") Then IO.File.Delete(tekkatal & "\" & Mid(RootNode.Tag, 2) & ".0")
+                If IO.File.Exists(tekkatal & "\" & impNomer & ".0") Then IO.File.Delete(tekkatal & "\" & impNomer & ".0")
             Else
                 MessageBox.Show("Удаление привязанных смет не производится!", "Обмен данными", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
@@ -319,6 +327,7 @@ Public Class frmChange
                     naim = naim & i.ToString
                 End While
                 IO.File.Copy(Clonefolder & "\" & j.ToString & ".0", tekfolder & "\" & i.ToString & ".0")
+                impNomer = i.ToString
                 ds.Clear()
                 ds.ReadXml(tekfolder & "\info.x")
                 row = ds.Tables(0).NewRow()
@@ -418,6 +427,7 @@ Public Class frmChange
                     naim = naim & i.ToString
                 End While
                 IO.File.Copy(Clonefolder & "\" & j.ToString & ".O", tekfolder & "\" & i.ToString & ".O")
+                impNomer = i.ToString
                 ds.Clear()
                 ds.ReadXml(tekfolder & "\info.x")
                 row = ds.Tables(0).NewRow()
@@ -506,6 +516,7 @@ Public Class frmChange
         Dim rowObj As DataView
         Dim pr As DialogResult
         RootNode = TreeDB.SelectedNode
+        If RootNode Is Nothing Then Exit Sub
         pr = MessageBox.Show("Вы хотите удалить - " & RootNode.Text & vbCrLf & _
                     "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
         If pr <> DialogResult.Yes Then Exit Sub

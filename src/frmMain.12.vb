@@ -302,6 +302,7 @@ Partial Public Class frmMain
 		sender.Enabled = False
 		frmK = New frmItog()
         frmK.ShowDialog()
+        frmK.Dispose()
 
 		' Totals are rebuilt only if the dialog left unaccepted changes in dn.
 		If mdsSm.Tables("dn").GetChanges Is Nothing = False Then

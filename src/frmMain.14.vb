@@ -61,6 +61,7 @@ Partial Public Class frmMain
                             InsNode(CType(FI.ResultValue, TreeNode))
                         End If
                         FI.Close()
+                        FI.Dispose()
                     Catch ex As Exception
                         MessageBox.Show(ex.Message)
                     End Try

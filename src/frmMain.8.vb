@@ -80,6 +80,7 @@ Partial Public Class frmMain
         ' off at the bottom. The width is the text width alone.
         Dim h As Single = e.Graphics.MeasureString(mi.Text, fnt).Height + 3
         Dim w As Single = e.Graphics.MeasureString(mi.Text, fnt).Width
+        fnt.Dispose()
         e.ItemHeight = CType(h, Integer)
         e.ItemWidth = CType(w, Integer)
     End Sub
@@ -189,9 +190,9 @@ Partial Public Class frmMain
                     dv(0).Delete()
                 End While
                 ' AcceptChanges commits the deletions, so the bin index is written without the
-                ' restored rows.
+                ' restored rows, once the object's file has left the bin.
                 dsFol.AcceptChanges()
-                CryptXml(dsFol, fPath & "\Корзина\info.x")
+                Dim dsBin As DataSet = dsFol.Copy()
                 ' Clear keeps the schema, so the same dataset can then be loaded with the target
                 ' folder's index.
                 dsFol.Clear()
@@ -218,6 +219,7 @@ Partial Public Class frmMain
                         i += 1
                     End While
                     File.Move(fPath & "\Корзина\" & nm.ToString & ".O", fPath & "\" & nfol & "\" & i.ToString & ".O")
+                    CryptXml(dsBin, fPath & "\Корзина\info.x")
 
                     EncryptXml(dsFol, fPath & "\" & nfol & "\info.x")
                     tdr1 = dsFol.Tables(0).NewRow
@@ -300,7 +302,7 @@ Partial Public Class frmMain
                 Dim sG As Short = dv(0).Item("G")
                 dv(0).Delete()
                 dsFol.AcceptChanges()
-                CryptXml(dsFol, fPath & "\Корзина\info.x")
+                Dim dsBin As DataSet = dsFol.Copy()
                 dsFol.Clear()
 
                 Try
@@ -322,6 +324,7 @@ Partial Public Class frmMain
                         i += 1
                     End While
                     File.Move(fPath & "\Корзина\" & nm.ToString & ".0", fPath & "\" & nfol & "\" & i.ToString & ".0")
+                    CryptXml(dsBin, fPath & "\Корзина\info.x")
 
                     EncryptXml(dsFol, fPath & "\" & nfol & "\info.x")
 

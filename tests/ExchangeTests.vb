@@ -129,4 +129,29 @@ Public Class ExchangeTests
                    Assert.True(File.Exists("Est/Импорт/1.0"))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub FailedImportUnderANewNumberKeepsTheEarlierImportAndDeleteWithoutANodeAsksNothing()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Export(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Ремонт кровли"))
+                   Dim importFirst As Action(Of frmChange) = Sub(change)
+                                                                 change.TreeDB.SelectedNode = change.TreeDB.Nodes(0).Nodes(0)
+                                                                 UI.Answer(DialogResult.Yes)
+                                                                 change.BtnDo.PerformClick()
+                                                             End Sub
+                   Import(main, importFirst)
+                   ' The exported file is gone: the second import, under number 2, fails and is rolled back.
+                   File.Delete("Обмен/1.0")
+                   UI.Messages.Clear()
+                   Import(main, Sub(change)
+                                    importFirst(change)
+                                    change.TreeDB.SelectedNode = Nothing
+                                    change.MDel.PerformClick()
+                                End Sub)
+                   Assert.Equal({"Импорт сметы - Ремонт кровли?", "Импорт отменен"}, UI.Messages.ToArray())
+                   Assert.Equal({"0 0 Ремонт кровли"}, Rows("Est/Импорт/info.x"))
+                   Assert.True(File.Exists("Est/Импорт/1.0"))
+               End Sub)
+    End Sub
 End Class

@@ -49,6 +49,31 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Public Sub RestoreWhoseFileCannotMoveLeavesTheItemInTheBin()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   For Each kind As String In {"rbLs", "rbOb"}
+                       main.TreeDB.SelectedNode = Estimates.Create(main, main.TreeDB.Nodes(0), kind, "Удаленная")
+                       UI.Answer(DialogResult.Yes)
+                       UI.Press(main.tBar, main.BtnDel)
+                   Next
+                   File.Delete("Est/Корзина/1.0")
+                   File.Delete("Est/Корзина/1.O")
+                   For i As Integer = 0 To 1
+                       main.TreeDB.SelectedNode = main.TreeDB.Nodes(1).Nodes(i)
+                       UI.Answer(DialogResult.Yes)
+                       main.MUnDel.PerformClick()
+                       Assert.Contains("FileNotFoundException", UI.Messages.Last())
+                   Next
+                   Assert.Equal(2, main.TreeDB.Nodes(1).Nodes.Count)
+                   Dim ds As New DataSet
+                   ds.ReadXml("Est/Корзина/info.x")
+                   Assert.Equal(2, ds.Tables(0).Rows.Count)
+                   Assert.Empty(main.TreeDB.Nodes(0).Nodes)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CopyAndPasteMakesANumberedCopy()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()

@@ -5,7 +5,7 @@ Namespace Global.System.Windows.Forms.Design
     Public Class FolderNameEditor
 
         Protected Enum FolderBrowserStyles
-            BrowseForEverything
+            RestrictToFilesystem
         End Enum
 
         Protected Enum FolderBrowserFolder
