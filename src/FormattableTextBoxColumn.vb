@@ -57,6 +57,7 @@ Public Class FormattableTextBoxColumn : Inherits DataGridTextBoxColumn
                     Catch ex As Exception
                         Console.WriteLine(ex.Message.ToString)
                     End Try
+                    format.Dispose()
 
                 Catch ex As Exception
                     Console.WriteLine(ex.Message.ToString)

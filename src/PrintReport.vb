@@ -104,6 +104,9 @@ Public Class frmPrintStiReport
                     ElseIf dv(i)("v") = 1 Or dv(i)("v") = 11 Then
                         s0 = 0
                         s1 = dv(i)("s")
+                    Else
+                        s0 = 0
+                        s1 = 0
                     End If
                     Nn = Nn + 1
                 Else
@@ -167,6 +170,9 @@ Public Class frmPrintStiReport
                     ElseIf dv(i)("v") = 1 Or dv(i)("v") = 11 Then
                         s0 = 0
                         s1 = dv(i)("s")
+                    Else
+                        s0 = 0
+                        s1 = 0
                     End If
                     Nn = Nn + 1
                 Else

@@ -124,6 +124,7 @@ Public Class frmItog
         Dim fnt As New Font("Tahoma", 8)
         e.ItemHeight = CInt(e.Graphics.MeasureString(mItem.Text, fnt).Height + 3)
         e.ItemWidth = CInt(e.Graphics.MeasureString(mItem.Text, fnt).Width)
+        fnt.Dispose()
     End Sub
     Private Sub MClose_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles MClose.DrawItem, MClose2.DrawItem
         Dim MITem As MenuItem = CType(sender, MenuItem)
@@ -248,7 +249,7 @@ Public Class frmItog
 
         ' The chosen temporary-buildings rate is written back only when the code changed. Its
         ' percent and sum come from the text boxes as shown.
-        If dvVr(0).Item("k") <> Vrem.SelectedValue Then
+        If dvVr.Count > 0 AndAlso dvVr(0).Item("k") <> Vrem.SelectedValue Then
             dvVr(0).BeginEdit()
             dvVr(0).Item("k") = Vrem.SelectedValue
             dvVr(0).Item("n") = Vrem.Text
@@ -296,6 +297,13 @@ Public Class frmItog
         End If
     End Sub
 
+    Private Sub frmItog_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        ' The estimate's dn table outlives the window, so its handlers go with the window.
+        RemoveHandler dvPr.Table.ColumnChanged, AddressOf Col_Changed
+        RemoveHandler dvPr.Table.RowDeleted, AddressOf Row_Deleted
+        RemoveHandler dvDop.Table.RowDeleted, AddressOf Row_Deleted
+    End Sub
+
     ''' <summary>Closing validates only what is shown: Mono validates the hidden cell editors too.</summary>
     Public Overrides Function ValidateChildren() As Boolean
         Return ValidateChildren(ValidationConstraints.Visible)
@@ -327,9 +335,10 @@ Public Class frmItog
         LsmItog()
     End Sub
     Private Sub Col_Changed(ByVal sender As Object, ByVal e As System.Data.DataColumnChangeEventArgs)
-        ' A cleared sum is stored as 0, so the Long sums in LsmItog never meet DBNull.
+        ' A cleared sum is stored as 0, so the Long sums in LsmItog never meet DBNull. The row
+        ' already holds the value here, so the 0 is set in the row, which raises this handler again.
         If IsDBNull(e.ProposedValue) And e.Column.ColumnName = "s" Then
-            e.ProposedValue = 0
+            e.Row(e.Column) = 0
         End If
         ' A change to "kn" reorders the sorted views. That can move rows before or after the "4"
         ' row, which changes its base.
@@ -449,6 +458,7 @@ Public Class frmItog
             End If
         End If
         frm.Close()
+        frm.Dispose()
         If CType(sender, Button).Name = "BtnDop" Then
             BtnDop.Enabled = True
         Else

@@ -275,6 +275,9 @@ Public Class frmSvod
                     ElseIf dv(i)("v") = 1 Or dv(i)("v") = 11 Then
                         ss0 = 0
                         ss1 = dv(i)("s")
+                    Else
+                        ss0 = 0
+                        ss1 = 0
                     End If
                     l = l + 1
                 Else
@@ -340,6 +343,9 @@ Public Class frmSvod
                     ElseIf dv(i)("v") = 1 Or dv(i)("v") = 11 Then
                         ss0 = 0
                         ss1 = dv(i)("s")
+                    Else
+                        ss0 = 0
+                        ss1 = 0
                     End If
                     l = l + 1
                 Else

@@ -139,6 +139,9 @@ Module modPublicVar
                         ElseIf dv(i)("v") = 1 Or dv(i)("v") = 11 Then
                             s = 0
                             s1 = dv(i)("s")
+                        Else
+                            s = 0
+                            s1 = 0
                         End If
                         ' kn numbers the groups from 1 within each kk. It goes into an Int16
                         ' column, so more than 32767 groups in one kk would fail on assignment.
@@ -205,6 +208,9 @@ Module modPublicVar
                         ElseIf dv(i)("v") = 1 Or dv(i)("v") = 11 Then
                             s = 0
                             s1 = dv(i)("s")
+                        Else
+                            s = 0
+                            s1 = 0
                         End If
                         kn = kn + 1
                     Else

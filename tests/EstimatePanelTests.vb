@@ -614,4 +614,59 @@ Public Class EstimatePanelTests
                    Assert.Empty(UI.Messages)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TotalsWindowTakesASumTypedAsZero()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   OpenNew(main)
+                   TypeLine(main, 0, "Кладка стен", 2, 100, 50)
+                   Dim totals As New List(Of String)
+                   UI.Answer(Sub(f)
+                                 Dim itog As frmItog = CType(f, frmItog)
+                                 UI.Answer(Sub(a)
+                                               Dim add As frmAddKf = CType(a, frmAddKf)
+                                               add.ChLB.SelectedIndex = 0
+                                               add.ChLB.SetItemChecked(0, True)
+                                               add.Tkr.Focus()
+                                               UI.Type(add.Tkr, "500")
+                                               add.BtnOkAdd.Focus()
+                                               add.BtnOkAdd.PerformClick()
+                                           End Sub)
+                                 itog.MAdd.PerformClick()
+                                 totals.Add(itog.TIt.Text)
+                                 UI.Click(itog.dgPr, 0, 4)
+                                 UI.Key(itog.ActiveControl, Keys.End)
+                                 For i As Integer = 1 To 3
+                                     UI.Key(itog.ActiveControl, Keys.Back)
+                                 Next
+                                 UI.Type(itog.ActiveControl, "0")
+                                 UI.Click(itog.dgPr, 0, 3)
+                                 totals.Add(itog.TIt.Text)
+                                 itog.BtnOk.PerformClick()
+                             End Sub)
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal({"800", "300"}, totals.ToArray())
+                   Assert.Equal(0L, main.mdsSm.Tables("dn").Select("kk=1").Single()("s"))
+                   Assert.Empty(UI.Messages)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TotalsWindowOfAnEstimateWithoutTemporaryBuildingsSaysSoAndCloses()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim est As TreeNode = Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Смета")
+                   Dim file As String = "Est/Мои сметы/" & Mid(CStr(est.Tag), 2) & ".0"
+                   Dim ds As New DataSet
+                   ds.ReadXml(file)
+                   ds.Tables("dn").Rows.Clear()
+                   ds.WriteXml(file)
+                   Estimates.Open(main, est)
+                   UI.Answer(Sub(f) CType(f, frmItog).BtnOk.PerformClick())
+                   main.BtnKfSm.PerformClick()
+                   Assert.Equal({"Произошла ошибка." & vbLf & "Данные отсутствуют."}, UI.Messages.ToArray())
+                   Assert.False(main.mdsSm.Tables("dn").GetChanges() IsNot Nothing)
+               End Sub)
+    End Sub
 End Class

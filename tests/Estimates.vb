@@ -22,11 +22,11 @@ Public Module Estimates
     End Sub
 
     ''' <summary>An object in "Мои сметы" with two estimates of different kinds attached and saved.</summary>
-    Public Function ObjectWithTwoEstimates(ByVal main As frmMain) As TreeNode
+    Public Function ObjectWithTwoEstimates(ByVal main As frmMain, Optional ByVal secondVid As Integer = 1) As TreeNode
         Dim folder As TreeNode = main.TreeDB.Nodes(0)
         Dim obj As TreeNode = Create(main, folder, "rbOb", "Школа")
         Create(main, folder, "rbLs", "Общестроительные работы", 0)
-        Create(main, folder, "rbLs", "Оборудование школы", 1)
+        Create(main, folder, "rbLs", "Оборудование школы", secondVid)
         Open(main, obj)
         UI.Answer(Sub(f)
                       Dim add As frmAddSm = CType(f, frmAddSm)

@@ -75,4 +75,32 @@ Public Class PrintExportTests
                    Assert.Equal({CObj(0S), 1S, 0S, "Отсутствует", 100L, 50L, 0L}, dn.ItemArray)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SummaryAndPrintStartEachBuildingsGroupFromItsOwnSums()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Estimates.ObjectWithTwoEstimates(main, 2)
+                   ' Contract works' temporary buildings, then those of other works, as their totals
+                   ' windows would have set them: the second group has no column of its own.
+                   For Each dr As DataRow In main.mdsSm.Tables("dn").Rows
+                       If CInt(dr("v")) Mod 10 = 2 Then
+                           dr("k") = 1
+                           dr("n") = "Промышленные здания"
+                       End If
+                       dr("s") = If(CInt(dr("v")) Mod 10 = 0, 100, 50)
+                   Next
+                   Dim shown As String() = Nothing
+                   UI.Answer(Sub(f)
+                                 shown = CType(CType(f, frmSvod).dgVr.DataSource, DataView).Cast(Of DataRowView).Select(Function(r) String.Join(" ", r("n"), r("s0"), r("s1"))).ToArray()
+                                 f.Close()
+                             End Sub)
+                   main.BtnKf.PerformClick()
+                   Dim expected As String() = {"Отсутствует 100 0", "Промышленные здания 0 0"}
+                   Assert.Equal(expected, shown)
+                   Dim data As DataSet = Nothing
+                   Printed(main, data)
+                   Assert.Equal(expected, data.Tables("dn").Select("kk=0", "k").Select(Function(r) String.Join(" ", r("n"), r("s0"), r("s1"))).ToArray())
+               End Sub)
+    End Sub
 End Class
