@@ -40,6 +40,7 @@ Public Class frmBBFin
         Try
             da.Fill(Fdt)
         Catch ex As Exception
+            MessageBox.Show("Произошла ошибка." & vbLf & "Данные отсутствуют.", "Подключение к данным", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Dim drView As DataRow
         Dim selNode As TreeNode
@@ -859,12 +860,14 @@ Public Class frmBBFin
             Dim frmT As New frmTex
             frmT.Owner = Me
             frmT.ShowDialog()
+            frmT.Dispose()
         ElseIf e.Button Is BtnDop Then
             If DgBBF.DataSource Is Nothing Then
                 Exit Sub
             End If
             Dim frmA As New frmInfo
             frmA.ShowDialog()
+            frmA.Dispose()
         End If
     End Sub
 

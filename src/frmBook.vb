@@ -1117,12 +1117,14 @@ Public Class frmBook
             Dim FTex As New frmTex
             FTex.Owner = Me
             FTex.ShowDialog()
+            FTex.Dispose()
         ElseIf e.Button Is Me.BtnInfo Then
             If Me.DgBB.DataSource Is Nothing Then
                 Exit Sub
             End If
             Dim FInfo As New frmInfo
             FInfo.ShowDialog()
+            FInfo.Dispose()
         End If
     End Sub
 
@@ -1185,10 +1187,10 @@ Public Class frmBook
 
     Private Sub DgBB_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DgBB.SizeChanged
         If Not Me.DgBB.TableStyles("obosn") Is Nothing Then
-            If Me.DgP.CaptionText = "Выбор поправок" Then
+            If Me.DgBB.CaptionText = "Выбор показателя" Then
                 ' The name column takes the grid width minus the other visible columns. An
-                ' 800-pixel DgBB gives namer 390 in indicator mode and 530 for analogues. DgP's
-                ' caption decides the mode because it is set together with DgBB's layout.
+                ' 800-pixel DgBB gives namer 390 in indicator mode and 530 for analogues. DgBB's
+                ' caption names its layout, also for a part 2 group, which sets no DgP caption.
                 Me.DgBB.TableStyles("obosn").GridColumnStyles("namer").Width = Me.DgBB.Width - 410
             Else
                 Me.DgBB.TableStyles("obosn").GridColumnStyles("namer").Width = Me.DgBB.Width - 270

@@ -90,11 +90,12 @@ Public Class frmFind
             Else
 
                 ' AND checks two different columns, OR checks one column twice; an empty fragment
-                ' becomes '%%'.
+                ' becomes '%%' with AND, and takes the other fragment with OR, where '%%' would
+                ' match every row.
                 If usl.SelectedIndex = 0 Then
                     uFind = "z.sl1 like '%" & tNaim1.Text.Replace("'", "''") & "%' and l1.sl like '%" & tNaim2.Text.Replace("'", "''") & "%'"
                 Else
-                    uFind = "l.sl like '%" & tNaim1.Text.Replace("'", "''") & "%' or l.sl like '%" & tNaim2.Text.Replace("'", "''") & "%'"
+                    uFind = "l.sl like '%" & IIf(tNaim1.Text = "", tNaim2.Text, tNaim1.Text).Replace("'", "''") & "%' or l.sl like '%" & IIf(tNaim2.Text = "", tNaim1.Text, tNaim2.Text).Replace("'", "''") & "%'"
                 End If
             End If
         End If

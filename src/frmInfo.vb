@@ -37,6 +37,8 @@ Public Class frmInfo
             Try
                 myAdapter.Fill(ds)
             Catch
+                MessageBox.Show("Произошла ошибка." & vbLf & "Данные отсутствуют.", "Подключение к данным", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End Try
 
             dv = New DataView(ds)
@@ -101,6 +103,8 @@ Public Class frmInfo
             Try
                 myAdapter.Fill(ds)
             Catch
+                MessageBox.Show("Произошла ошибка." & vbLf & "Данные отсутствуют.", "Подключение к данным", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End Try
             TOpis.Text = ds.Rows(0).Item("opis").ToString
             LOpis.Text = "Описание комплекса работ"

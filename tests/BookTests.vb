@@ -191,6 +191,24 @@ Public Class BookTests
     End Sub
 
     <Fact>
+    Public Sub InformationWithADamagedDatabaseSaysSoForAnAnalogueAndAComplex()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim db As Byte() = File.ReadAllBytes("Bdemo3.est")
+                   For Each path As Integer() In {New Integer() {2, 0}, New Integer() {1, 0, 0, 0, 0, 0}}
+                       File.WriteAllBytes("Bdemo3.est", db)
+                       Dim book As frmBook = Browse(main, path)
+                       File.WriteAllText("Bdemo3.est", "повреждена")
+                       UI.Answer(DialogResult.OK)
+                       UI.Answer(Sub(f) f.Close())
+                       UI.Press(book.TBarBB, book.BtnInfo)
+                       book.Close()
+                   Next
+                   Assert.Equal({"Произошла ошибка." & vbLf & "Данные отсутствуют.", "Произошла ошибка." & vbLf & "Данные отсутствуют."}, UI.Messages.ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SearchByWordsShowsOnlyTheMatchingBranch()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
@@ -198,6 +216,16 @@ Public Class BookTests
                    Dim found As frmBBFin = Search(book, "", "ГРУНТ", "экскаватор")
                    Assert.True(found.Visible)
                    Assert.Equal({"Земляные работы"}, found.TreeBBF.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchByEitherOfTwoWordsWithOneTypedShowsOnlyItsBranch()
+        UI.Run(Sub()
+                   Dim main As frmMain = UI.NewMain()
+                   Dim book As frmBook = Browse(main)
+                   Dim found As frmBBFin = Search(book, "", "", "экскаватор", True)
+                   Assert.Equal({"Земляные работы"}, found.TreeBBF.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) n.Text).ToArray())
                End Sub)
     End Sub
 
