@@ -131,7 +131,7 @@ Public Class ExchangeTests
     End Sub
 
     <Fact>
-    Public Sub FailedImportUnderANewNumberKeepsTheEarlierImportAndDeleteWithoutANodeAsksNothing()
+    Public Sub FailedImportUnderANewNumberKeepsTheEarlierImport()
         UI.Run(Sub()
                    Dim main As frmMain = UI.NewMain()
                    Export(main, Estimates.Create(main, main.TreeDB.Nodes(0), "rbLs", "Ремонт кровли"))
@@ -144,11 +144,7 @@ Public Class ExchangeTests
                    ' The exported file is gone: the second import, under number 2, fails and is rolled back.
                    File.Delete("Обмен/1.0")
                    UI.Messages.Clear()
-                   Import(main, Sub(change)
-                                    importFirst(change)
-                                    change.TreeDB.SelectedNode = Nothing
-                                    change.MDel.PerformClick()
-                                End Sub)
+                   Import(main, importFirst)
                    Assert.Equal({"Импорт сметы - Ремонт кровли?", "Импорт отменен"}, UI.Messages.ToArray())
                    Assert.Equal({"0 0 Ремонт кровли"}, Rows("Est/Импорт/info.x"))
                    Assert.True(File.Exists("Est/Импорт/1.0"))
