@@ -143,7 +143,8 @@ Partial Public Class frmMain
             ' bin index is rewritten and the dataset is cleared for the target folder.
             dtFol = dsFol.Tables(0).Clone
             ' Fills dsFol from the bin's encrypted index. The filters below read from it, and
-            ' CryptXml writes it back once the restored rows are removed.
+            ' CryptXml writes it back without the restored rows once the item's file has left
+            ' the bin.
             EncryptXml(dsFol, fPath & "\Корзина\info.x")
             dv = New DataView(dsFol.Tables(0))
 
