@@ -666,7 +666,7 @@ Public Class EstimatePanelTests
                    UI.Answer(Sub(f) CType(f, frmItog).BtnOk.PerformClick())
                    main.BtnKfSm.PerformClick()
                    Assert.Equal({"Произошла ошибка." & vbLf & "Данные отсутствуют."}, UI.Messages.ToArray())
-                   Assert.False(main.mdsSm.Tables("dn").GetChanges() IsNot Nothing)
+                   Assert.Null(main.mdsSm.Tables("dn").GetChanges())
                End Sub)
     End Sub
 End Class
