@@ -1,5 +1,4 @@
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
 #Region " Ôîðìà îôîðììëåíèÿ â ñòèëå Windows Forms "
 

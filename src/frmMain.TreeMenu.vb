@@ -2,12 +2,6 @@ Imports System.IO
 
 Partial Public Class frmMain
 
-    Inherits System.Windows.Forms.Form
-
-#Region " Переменные "
-
-#End Region
-
 #Region " Клиппборд "
 
     Private Sub MPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MPaste.Click

@@ -9,16 +9,6 @@ Imports System.IO
 #End Region
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
-
-#Region " Private "
-
-#End Region
-
-#Region " Windows Form Designer generated code "
-
-#End Region
-
 
 #Region " Edit Tree "
 

@@ -3,7 +3,6 @@ Imports System.Security.Cryptography
 Imports System.Data.OleDb
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Selects the node under the cursor, except while PanSm is shown, then sets the menu for the

@@ -1,8 +1,5 @@
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-#End Region
     Private Sub MenuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuAbout.Click
         Dim formA As New frmAbout
         formA.ShowDialog()

@@ -5,10 +5,6 @@ Imports System.Math
 Imports System.Globalization
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
-
-#Region " Windows Form Designer generated code "
-#End Region
 
     ''' <summary>
     ''' mdtvid must already exist and have no columns. A second call adds duplicate column names and

@@ -6,8 +6,6 @@ Imports System.IO
 Imports Stimulsoft.Base.Utils
 Imports System.Xml
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
-
 
     Private Sub tBar_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tBar.ButtonClick
         Select Case True

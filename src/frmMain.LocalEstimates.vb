@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On 
 Partial Public Class frmMain
-	Inherits System.Windows.Forms.Form
 #Region "методы работы с ЛСМ"
 	Private Sub SaveLsm(ByVal selnode As System.Windows.Forms.TreeNode, ByVal tekfolder As String, ByVal boss As Short)
 		Dim tmpds As New DataSet

@@ -8,11 +8,7 @@ Imports System.Data
 Imports System.Data.SqlClient
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
 #Region "обработка кнопок управления"
 
     Private Sub BtnNo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnNo.Click

@@ -3,10 +3,6 @@ Imports System.IO
 Imports System.Math
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
-
-#Region " Обнулить "
-#End Region
 
 #Region " Удаление узла  "
     Private Sub DelNode(ByVal selnode As TreeNode)

@@ -5,7 +5,6 @@ Imports System.Runtime.InteropServices
 
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
 #Region " Хранимые процедуры "
     ''' <summary>
