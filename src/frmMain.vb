@@ -1,6 +1,6 @@
 Partial Public Class frmMain
 
-#Region " Ôîðìà îôîðììëåíèÿ â ñòèëå Windows Forms "
+#Region " Форма оформмления в стиле Windows Forms "
 
     ''' <summary>
     ''' InitializeComponent creates every control declared below. Any setup code that touches
@@ -30,8 +30,8 @@ Partial Public Class frmMain
         MyBase.Dispose(disposing)
     End Sub
 
-    'Îáÿçàòåëüíàÿ äëÿ êîíñòðóêòîðà Windows ôîðìû - íå èçìåíÿòü
-    ' íåîáõîäèìîå ïðîñòðàíñòâî èìåí
+    'Обязательная для конструктора Windows формы - не изменять
+    ' необходимое пространство имен
     Private components As System.ComponentModel.IContainer
 
     ''' <summary>
