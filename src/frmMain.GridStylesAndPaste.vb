@@ -597,7 +597,7 @@ Partial Public Class frmMain
         End If
     End Sub
     Private Sub Reg_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Reg.KeyPress, BtnDo.KeyPress
-        If e.KeyChar = Convert.ToChar(27) Then
+        If e.KeyChar = ChrW(Keys.Escape) Then
             mReg.Checked = False
         End If
     End Sub
@@ -606,7 +606,7 @@ Partial Public Class frmMain
         ' Esc reverts the last edit. Clearing the undo buffer stops a second Esc from restoring
         ' the typed text. sender is late-bound, so every listed control must support Undo and
         ' ClearUndo.
-        If e.KeyChar = Convert.ToChar(27) Then sender.Undo() : sender.ClearUndo()
+        If e.KeyChar = ChrW(Keys.Escape) Then sender.Undo() : sender.ClearUndo()
     End Sub
 
 End Class
