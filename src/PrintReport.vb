@@ -14,7 +14,6 @@ Public Class frmPrintStiReport
     End Sub
 
     Dim dt As DataTable, dv As DataView
-    Dim dvVr As DataView, dvPr As DataView, dvDop As DataView
 
     ''' <summary>
     ''' Builds the "dn" table the summary report prints: one row per distinct (k, n) in each kk

@@ -38,7 +38,6 @@ Public Class frmAddKf
     End Sub
 
     Private Sub frmAddKf_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim dt As New DataTable
         Dim dc As DataColumn
         dsSpr.Clear()
         dsSpr.ReadXmlSchema(fPath & "\dsSpr.xsd")

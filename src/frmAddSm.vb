@@ -13,7 +13,6 @@ Public Class frmAddSm
     Dim moResultValue As Object
     Dim dsFolder As New DataSet
     Dim dv As DataView
-    Dim dr As DataRow
     Dim selnode As TreeNode
     Dim mdtvid As New DataTable
     Public Property ResultValue() As Object

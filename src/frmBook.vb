@@ -321,7 +321,6 @@ Public Class frmBook
     ''' ListBB and adds them to the tree on the first visit.
     ''' </summary>
     Private Sub TreeIzm(ByVal selNode As TreeNode)
-        Dim mdtBBP, mdtBBPA As New DataTable
         Dim bChild As Boolean = False
         Dim bm As BindingManagerBase
         Dim sTypeShifr, sPart, sNomer, nomB As Byte

@@ -86,7 +86,6 @@ Public Class frmChange
         Dim dir As IO.DirectoryInfo
         Dim rowT, row1 As DataRow
         Dim ds As New DataSet
-        Dim dsView As New DataSet
         TreeDB.Nodes.Clear()
         dir = New IO.DirectoryInfo(tekpath)
         ds.ReadXmlSchema(fPath & "\dsFol.xsd")

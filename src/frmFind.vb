@@ -33,7 +33,6 @@ Public Class frmFind
         Dim np As Short
         Dim nn As Short
         Dim nt As Short
-        Dim n As Short
 
         If rbShifr.Checked = True Then
             If tShifr.Text = "" Then

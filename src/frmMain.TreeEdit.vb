@@ -179,8 +179,6 @@ Partial Public Class frmMain
     ''' navigation is cancelled unless obnTree is set.
     ''' </summary>
     Private Sub TreeDB_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles TreeDB.BeforeCollapse, TreeDB.BeforeExpand, TreeDB.BeforeSelect
-        Dim Action As TreeViewAction = e.Action
-
         If PanSm.Visible Or PanLsm.Visible Then
             If Not obnTree Then e.Cancel = True
         Else

@@ -261,5 +261,4 @@ Partial Public Class frmMain
     ''' rights, while reading usually does not.
     ''' </summary>
     Private pRegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
-    Private val As Object
 End Class
