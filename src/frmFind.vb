@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Public Class frmFind
-    Inherits System.Windows.Forms.Form
  
     Private Sub BtnEsc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEsc.Click
         Me.Close()

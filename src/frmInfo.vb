@@ -1,5 +1,4 @@
 Public Class frmInfo
-    Inherits System.Windows.Forms.Form
 
 #Region " Код, автоматически создаваемый конструктором форм Windows "
 

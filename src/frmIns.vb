@@ -5,7 +5,6 @@ Imports System.IO
 ''' written.
 ''' </summary>
 Public Class frmIns
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Set only on OK, to the new TreeNode.

@@ -1,5 +1,4 @@
 Public Class frmItog
-    Inherits System.Windows.Forms.Form
 
     Private dvVr As DataView
     Private dvPr As DataView
