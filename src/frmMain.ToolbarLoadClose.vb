@@ -653,10 +653,9 @@ Partial Public Class frmMain
         If PanSm.Visible = True Or PanLsm.Visible = True Then
             ZapGL()
         End If
-        ' Visual Basic ignores case, so MdsSm is the same field as mdsSm. It is Nothing when no
-        ' sheet has been opened yet.
-        If Not MdsSm Is Nothing Then
-            If MdsSm.HasChanges = True Then
+        ' mdsSm is Nothing when no sheet has been opened yet.
+        If Not mdsSm Is Nothing Then
+            If mdsSm.HasChanges = True Then
                 Dim tNode As TreeNode = TreeDB.SelectedNode
                 If PanSm.Visible = True Then
                     ' On exit the prompt offers only Yes or No. The form closes either way, and No
