@@ -283,7 +283,7 @@ Public Class frmPrintStiReport
             Next
 
         Catch ex As Exception
-            MessageBox.Show("Произошла ошибка." & Chr(10) & "Данные отсутствуют.", "Подключение к данным", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Произошла ошибка." & vbLf & "Данные отсутствуют.", "Подключение к данным", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

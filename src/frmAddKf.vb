@@ -125,7 +125,7 @@ Public Class frmAddKf
             Tkr.Text = Tkr.Text.Replace(".", ",")
         End If
         If Not IsNumeric(Tkr.Text) Then
-            MessageBox.Show("Значение коэффициента неверно." & Chr(13) & Chr(10) & "Допускается использование символов '0123456789" & ch & "'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Значение коэффициента неверно." & vbCrLf & "Допускается использование символов '0123456789" & ch & "'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             e.Cancel = True
         End If
     End Sub

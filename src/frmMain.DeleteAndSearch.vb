@@ -23,16 +23,16 @@ Partial Public Class frmMain
         ' are its Nomer. An "x" prefix marks a node inside the bin, so the Nomer then starts at
         ' the third character.
         If Mid(selnode.Tag, 1, 1) = "x" Then
-            rez = MessageBox.Show("Вы хотите удалить - " & selnode.Text & " из корзины." & Chr(10) & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
+            rez = MessageBox.Show("Вы хотите удалить - " & selnode.Text & " из корзины." & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
         ElseIf selnode.Tag = "P" Then
             If selnode.FirstNode Is Nothing Then
-                rez = MessageBox.Show("Вы хотите удалить - " & selnode.Text & Chr(10) & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
+                rez = MessageBox.Show("Вы хотите удалить - " & selnode.Text & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
             Else
-                MessageBox.Show("Удаление папки - " & selnode.Text & " невозможно." & Chr(10) & "Папка содержит данные!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("Удаление папки - " & selnode.Text & " невозможно." & vbLf & "Папка содержит данные!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
         ElseIf Control.ModifierKeys = Keys.Shift Then
-            rez = MessageBox.Show("Вы хотите удалить - " & selnode.Text & Chr(10) & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
+            rez = MessageBox.Show("Вы хотите удалить - " & selnode.Text & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
             nud = True
         Else
             rez = MessageBox.Show("Поместить - " & selnode.Text & " в корзину?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
@@ -310,7 +310,7 @@ Partial Public Class frmMain
             Else
                 ' This is reached for estimates whose parent is an object, whether in a folder or
                 ' in the bin.
-                MessageBox.Show("Удаление сметы - " & selnode.Text & " невозможно." & Chr(10) & "Смета используется в объекте", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("Удаление сметы - " & selnode.Text & " невозможно." & vbLf & "Смета используется в объекте", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
     End Sub

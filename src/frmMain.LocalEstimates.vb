@@ -265,7 +265,7 @@ Partial Public Class frmMain
 						mydv(i).EndEdit()
 						s2 += mydv(i).Item("s")
 						If i <> mydv.Count - 1 Then
-							MessageBox.Show("Строка НДС должна быть последней!" & Chr(13) & Chr(10) & "Сводный сметный расчет составлен неверно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+							MessageBox.Show("Строка НДС должна быть последней!" & vbCrLf & "Сводный сметный расчет составлен неверно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
 						End If
 					Else
 						mydv(i).BeginEdit()
@@ -283,7 +283,7 @@ Partial Public Class frmMain
 				For i = 0 To mydv.Count - 1
 					If mydv(i).Item("k") = "4" Then
 						If Not i = mydv.Count - 1 Then
-							MessageBox.Show("Строка НДС должна быть последней!" & Chr(13) & Chr(10) & "Сводный сметный расчет составлен неверно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+							MessageBox.Show("Строка НДС должна быть последней!" & vbCrLf & "Сводный сметный расчет составлен неверно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
 						End If
 					End If
 				Next
@@ -421,10 +421,10 @@ Partial Public Class frmMain
 			mdsSm.Tables(0).Rows(0).Item("FS") = DT2Lsm.Text
 			mdsSm.Tables(0).Rows(0).EndEdit()
 		Catch ex As ConstraintException
-			MessageBox.Show("Раздел с таким номером уже есть!" & Chr(13) & Chr(10) & "Сохранение невозможно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+			MessageBox.Show("Раздел с таким номером уже есть!" & vbCrLf & "Сохранение невозможно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			drr.CancelEdit()
 		Catch ex1 As ArgumentException
-			MessageBox.Show("ВНИМАНИЕ! Номер раздела отсутствует," & Chr(13) & Chr(10) & "или введен неверно. Сохранение невозможно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+			MessageBox.Show("ВНИМАНИЕ! Номер раздела отсутствует," & vbCrLf & "или введен неверно. Сохранение невозможно!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			drr.CancelEdit()
 		Catch ex2 As Exception
 			MessageBox.Show("Невозможно записать раздел!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)

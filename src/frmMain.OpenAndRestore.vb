@@ -6,7 +6,7 @@ Partial Public Class frmMain
         Try
             OpenSm()
         Catch Ex As Exception
-            MessageBox.Show("Произошла ошибка чтения!" & Chr(13) & Chr(10) & _
+            MessageBox.Show("Произошла ошибка чтения!" & vbCrLf & _
             "Требуется восстановление данных!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' A tag starting with "O" marks an object node; anything else is treated as an
             ' estimate. The bindings are cleared so the controls no longer point at partly loaded

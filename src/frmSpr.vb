@@ -306,7 +306,7 @@ Public Class frmSpr
         ' comma-decimal culture. Empty text fails the check and keeps focus in the cell.
         tb.Text = tb.Text.Replace(".", ",")
         If Not IsNumeric(tb.Text) Then
-            MessageBox.Show("Значение неверно." & Chr(13) & Chr(10) & "Допускается использование символов '0123456789,'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Значение неверно." & vbCrLf & "Допускается использование символов '0123456789,'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             e.Cancel = True
         End If
     End Sub

@@ -323,7 +323,7 @@ Module modPublicVar
     Catch ex As System.Exception
       ' Any failure lands here, for example a missing "dn" table or a value that will not convert.
       ' Rows already added stay in dt.
-      MessageBox.Show("Произошла ошибка." & Chr(10) & "Данные отсутствуют.", "Подключение к данным", MessageBoxButtons.OK, MessageBoxIcon.Error)
+      MessageBox.Show("Произошла ошибка." & vbLf & "Данные отсутствуют.", "Подключение к данным", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
   End Sub
 End Module
