@@ -36,7 +36,7 @@ Partial Public Class frmMain
 
 		'теперь info.x
 		tmpds.ReadXmlSchema(fPath & "\dsFol.xsd")
-		' The dataset is filled from the encrypted file, edited, then written back with CryptXml.
+		' The dataset is filled from info.x, edited, then written back with CryptXml.
 		EncryptXml(tmpds, fPath & "\" & tekfolder & "\info.x")
 
 		'Перезаписываем в дереве

@@ -137,7 +137,7 @@ Partial Public Class frmMain
             ' Empty copy of the index schema. It holds the object's child estimate rows while the
             ' bin index is rewritten and the dataset is cleared for the target folder.
             dtFol = dsFol.Tables(0).Clone
-            ' Fills dsFol from the bin's encrypted index. The filters below read from it, and
+            ' Fills dsFol from the bin's index. The filters below read from it, and
             ' CryptXml writes it back without the restored rows once the item's file has left
             ' the bin.
             EncryptXml(dsFol, fPath & "\Корзина\info.x")
